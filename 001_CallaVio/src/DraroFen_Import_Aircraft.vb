@@ -784,6 +784,8 @@ Public Class DraroFen_Import_Aircraft
                      "Usefull_Load_Kgs")
         DraroFen_AircraftProps.Num_Engines = CInt(ReadIni(currAircraftPath & "\aircraft.cfg", "Aircraft Details",
                      "Num_Engines"))
+        DraroFen_AircraftProps.Engine_Type = ReadIni(currAircraftPath & "\aircraft.cfg", "Aircraft Details",
+                     "Engine_Type")
         DraroFen_AircraftProps.Cabin_Type = ReadIni(currAircraftPath & "\aircraft.cfg", "Aircraft Details",
                      "Cabin_Type")
         DraroFen_AircraftProps.FS_Aircraft_Path = ReadIni(currAircraftPath & "\aircraft.cfg", "Aircraft Details",

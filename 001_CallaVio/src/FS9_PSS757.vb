@@ -41,13 +41,11 @@ Public Class FS9_PSS757
                 ' ToLower plus CompareMethod.Text makes the label match case-insensitive. It
                 ' is a substring test, so any line containing the word matches.
                 If InStr(perfData(i).Trim.ToLower, "engines", CompareMethod.Text) > 0 Then
-                    With DraroFen_AircraftProps
-                        ' Engines takes the text after the first colon. Anything after a
-                        ' second colon is dropped.
-                        Dim temp() As String = perfData(i).Split(":")
-                        .Engines = temp(1)
+                    ' Engines takes the text after the first colon. Anything after a
+                    ' second colon is dropped.
+                    Dim temp() As String = perfData(i).Split(":")
+                    DraroFen_AircraftProps.Engines = temp(1)
 
-                    End With
                     engineDataFound = True
                     ' The first matching line decides; no further lines are examined.
                     Exit For

@@ -140,7 +140,7 @@ Public Class FS9_PSSA330
                 DraroFen_AircraftProps.Usefull_Load_Kgs = "36454.5"
             Case 300
                 DraroFen_AircraftProps.Usefull_Load_Lbs = "101000"
-                DraroFen_AircraftProps.Usefull_Load_Kgs = "45091"
+                DraroFen_AircraftProps.Usefull_Load_Kgs = "45909.1"
         End Select
     End Sub
 #End Region

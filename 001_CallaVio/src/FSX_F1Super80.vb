@@ -146,7 +146,7 @@ Public Class FSX_F1Super80
             Dim n As Integer
             Dim temp() As String
             For n = 0 To perfData.Length - 1
-                If InStr(perfData(n).Trim.ToLower, "wing span", CompareMethod.Text) > 0 Or InStr(perfData(n).Trim.ToLower, "wing span", CompareMethod.Text) > 0 Then
+                If InStr(perfData(n).Trim.ToLower, "wingspan", CompareMethod.Text) > 0 Or InStr(perfData(n).Trim.ToLower, "wing span", CompareMethod.Text) > 0 Then
                     temp = perfData(n).Split(":"c)
                     If temp Is Nothing Then
                         Exit For

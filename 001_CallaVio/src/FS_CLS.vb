@@ -347,7 +347,7 @@ Public Class FS_CLS
             Dim ctr As Integer
             If Not perfData Is Nothing Then
                 For ctr = 0 To perfData.Length - 1 Step 1
-                    If InStr(perfData(ctr).Trim.ToLower, "height", CompareMethod.Text) > 0 Or InStr(perfData(ctr).Trim.ToLower, "lenght", CompareMethod.Text) > 0 Then
+                    If InStr(perfData(ctr).Trim.ToLower, "height", CompareMethod.Text) > 0 Then
                         strStart = InStr(perfData(ctr).ToLower, "height", CompareMethod.Text)
                         tmp = Strings.Mid(perfData(ctr), strStart + 7)
                         DraroFen_AircraftProps.Height_Ft = tmp
@@ -380,7 +380,7 @@ Public Class FS_CLS
             Dim ctr As Integer
             If Not perfData Is Nothing Then
                 For ctr = 0 To perfData.Length - 1 Step 1
-                    If InStr(perfData(ctr).Trim.ToLower, "span", CompareMethod.Text) > 0 Or InStr(perfData(ctr).Trim.ToLower, "lenght", CompareMethod.Text) > 0 Then
+                    If InStr(perfData(ctr).Trim.ToLower, "span", CompareMethod.Text) > 0 Then
                         strStart = InStr(perfData(ctr).ToLower, "span", CompareMethod.Text)
                         ' The offset is 5 because "span" is four characters plus one separator.
                         ' For "Wingspan: 112 ft", "span" is found at 5 and Mid from 10 gives " 112

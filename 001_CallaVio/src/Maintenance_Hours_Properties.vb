@@ -164,6 +164,7 @@ Public Class Maintenance_Hours_Properties
             Tyres = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Current Hours", "Tyres", False))
             Pitot = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Current Hours", "Pitot", False))
             StaticVents = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Current Hours", "StaticVents", False))
+            Vacuum = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Current Hours", "Vacuum", False))
             Hydraulics = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Current Hours", "Hydraulics", False))
             Brakes = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Current Hours", "Brakes", False))
         Else
@@ -184,6 +185,7 @@ Public Class Maintenance_Hours_Properties
             Tyres = 0
             Pitot = 0
             StaticVents = 0
+            Vacuum = 0
             Hydraulics = 0
             Brakes = 0
         End If
@@ -214,6 +216,7 @@ Public Class Maintenance_Hours_Properties
             TotalHoursTyres = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Total Hours", "TotalHoursTyres", False))
             TotalHoursPitot = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Total Hours", "TotalHoursPitot", False))
             TotalHoursStaticVents = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Total Hours", "TotalHoursStaticVents", False))
+            TotalHoursVacuum = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Total Hours", "TotalHoursVacuum", False))
             TotalHoursHydraulics = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Total Hours", "TotalHoursHydraulics", False))
             TotalHoursBrakes = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Total Hours", "TotalHoursBrakes", False))
         Else
@@ -235,6 +238,7 @@ Public Class Maintenance_Hours_Properties
             TotalHoursTyres = 0
             TotalHoursPitot = 0
             TotalHoursStaticVents = 0
+            TotalHoursVacuum = 0
             TotalHoursHydraulics = 0
             TotalHoursBrakes = 0
 
@@ -275,6 +279,7 @@ Public Class Maintenance_Hours_Properties
             StatusTyres = DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Status", "StatusTyres", False)
             StatusPitot = DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Status", "StatusPitot", False)
             StatusStaticVents = DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Status", "StatusStaticVents", False)
+            StatusVacuum = DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Status", "StatusVacuum", False)
             StatusHydraulics = DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Status", "StatusHydraulics", False)
             StatusBrakes = DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Status", "StatusBrakes", False)
         Else
@@ -296,6 +301,7 @@ Public Class Maintenance_Hours_Properties
             StatusTyres = "Clear"
             StatusPitot = "Clear"
             StatusStaticVents = "Clear"
+            StatusVacuum = "Clear"
             StatusHydraulics = "Clear"
             StatusBrakes = "Clear"
         End If
@@ -323,6 +329,7 @@ Public Class Maintenance_Hours_Properties
             HealthTyres = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Health", "HealthTyres", False))
             HealthPitot = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Health", "HealthPitot", False))
             HealthStaticVents = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Health", "HealthStaticVents", False))
+            HealthVacuum = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Health", "HealthVacuum", False))
             HealthHydraulics = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Health", "HealthHydraulics", False))
             HealthBrakes = CSng(DraroFenUtil.DraroFen_INIFile.ReadIni(filename, "Health", "HealthBrakes", False))
         Else
@@ -343,6 +350,7 @@ Public Class Maintenance_Hours_Properties
             HealthTyres = 100
             HealthPitot = 100
             HealthStaticVents = 100
+            HealthVacuum = 100
             HealthHydraulics = 100
             HealthBrakes = 100
         End If
