@@ -35,6 +35,11 @@ Public Class FSUIPC_Controls
         If FSUIPC_Data.dwResult = 0 Then requestNumFlapSettings() Else RaiseEvent connectionClosed() : Exit Sub
         If FSUIPC_Data.dwResult = 0 Then requestFlapsPosn() Else RaiseEvent connectionClosed() : Exit Sub
         If FSUIPC_Data.dwResult = 0 Then requestGearPosn() Else RaiseEvent connectionClosed() : Exit Sub
+        If FSUIPC_Data.dwResult = 0 Then requestAileronDeflection() Else RaiseEvent connectionClosed() : Exit Sub
+        If FSUIPC_Data.dwResult = 0 Then requestRudderDeflection() Else RaiseEvent connectionClosed() : Exit Sub
+        If FSUIPC_Data.dwResult = 0 Then requestElevatorDeflection() Else RaiseEvent connectionClosed() : Exit Sub
+        If FSUIPC_Data.dwResult = 0 Then requestGearRetractables() Else RaiseEvent connectionClosed() : Exit Sub
+        If FSUIPC_Data.dwResult = 0 Then requestFlapsAvailable() Else RaiseEvent connectionClosed() : Exit Sub
         If FSUIPC_Data.dwResult = 0 Then RaiseEvent sendData(FSUIPC_Data.mStruct6) Else RaiseEvent connectionClosed() : Exit Sub
         
     End Sub

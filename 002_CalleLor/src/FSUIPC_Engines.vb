@@ -462,7 +462,7 @@ Public Class FSUIPC_Engines
                     result = mFSUIPCFunctions.FSUIPC_Get(token, fData)
                     If result Then
                         ' Uses the same scaling as the other throttles, where 16384 maps to 100.
-                        mStruct4.engineThrottleLeverPosn2 = CInt(fData * 100 / 16384)
+                        mStruct4.engineThrottleLeverPosn4 = CInt(fData * 100 / 16384)
                     End If
                 End If
             End If

@@ -1,5 +1,4 @@
 Imports System.Net.Sockets
-Imports menu
 
 ''' <summary>
 ''' Reads one set of environment values per requestData call through the shared FSUIPC_Data state
