@@ -24,6 +24,20 @@ Public Class SimConnectEnums
     ''' </summary>
     ''' <remarks></remarks>
     Public Enum EVENT_ID
+        EVENT_1SEC
+        EVENT_4SEC
+        EVENT_6SEC
+        EVENT_SIM_START
+        EVENT_SIM_STOP
+        EVENT_VIEW
+        EVENT_AIRCRAFT_LOADED
+        EVENT_CRASH_RESET
+        EVENT_FLIGHT_LOAD
+        EVENT_FLIGHT_SAVE
+        EVENT_FLIGHTPLAN_ACTIVATED
+        EVENT_PANEL_SPEED_UP
+        EVENT_PANEL_SPEED_DOWN
+        EVENT_SIM_SECONDS
         ''' <summary>
         ''' The members after this one continue the count, so EVENT_TEXT is 18 and EVENT_CRASHED is
         ''' 19.

@@ -418,7 +418,7 @@ Public Class SimConnect_Main
         ' Each request ID must match the struct registered for its definition. A mismatched cast
         ' throws inside ReceiveMessage and is reported by Recieve as a Sim Error.
         Select Case data.dwRequestID
-            Case SimConnectEnums.DATA_REQUESTS.REQUEST_BASEDATA
+            Case SimConnectEnums.DATA_REQUESTS.REQUEST_GENERAL
                 gen = CType(data.dwData(0), Struct1)
                 ' These two fields are overwritten with state kept in this class. Paused comes
                 ' from the system events and jetway from the toggles sent, so whatever the sim
@@ -655,6 +655,12 @@ Public Class SimConnect_Main
         RaiseEvent sendSimconnectMessage(value)
     End Sub
     Private Sub mSimconnectCofG_sendData(value As String) Handles mSimconnectCofG.sendData
+        RaiseEvent sendSimconnectMessage(value)
+    End Sub
+    Private Sub mSimconnectPayload_sendData(value As String) Handles mSimconnectPayload.sendData
+        RaiseEvent sendSimconnectMessage(value)
+    End Sub
+    Private Sub mSimconnectWx_sendData(value As String) Handles mSimconnectWx.sendData
         RaiseEvent sendSimconnectMessage(value)
     End Sub
 
