@@ -150,7 +150,7 @@ Public Class Sim_Main
             dataStruct.payloadStationweight54 = CType(value.payloadStationweight54, Single)
             dataStruct.payloadStationweight55 = CType(value.payloadStationweight55, Single)
             dataStruct.payloadStationweight56 = CType(value.payloadStationweight56, Single)
-            dataStruct.payloadStationweight57 = CType(value.payloadStationweight56, Single)
+            dataStruct.payloadStationweight57 = CType(value.payloadStationweight57, Single)
             dataStruct.payloadStationweight58 = CType(value.payloadStationweight58, Single)
             dataStruct.payloadStationweight59 = CType(value.payloadStationweight59, Single)
             dataStruct.payloadStationweight60 = CType(value.payloadStationweight60, Single)
@@ -284,7 +284,7 @@ Public Class Sim_Main
             dataStruct.engine3Running = value.engine3Running
             dataStruct.engine4Running = value.engine4Running
             dataStruct.hydraulic1pressure = value.hydraulic1pressure
-            dataStruct.hydraulic2pressure = value.hydraulic3pressure
+            dataStruct.hydraulic2pressure = value.hydraulic2pressure
             dataStruct.hydraulic3pressure = value.hydraulic3pressure
             dataStruct.hydraulic4pressure = value.hydraulic4pressure
             dataStruct.engineThrottleLeverPosn1 = value.engineThrottleLeverPosn1
@@ -556,7 +556,7 @@ Public Class Sim_Main
             dataStruct.engine3Running = value.engine3Running
             dataStruct.engine4Running = value.engine4Running
             dataStruct.hydraulic1pressure = value.hydraulic1pressure
-            dataStruct.hydraulic2pressure = value.hydraulic3pressure
+            dataStruct.hydraulic2pressure = value.hydraulic2pressure
             dataStruct.hydraulic3pressure = value.hydraulic3pressure
             dataStruct.hydraulic4pressure = value.hydraulic4pressure
             dataStruct.engineThrottleLeverPosn1 = value.engineThrottleLeverPosn1
@@ -620,6 +620,74 @@ Public Class Sim_Main
         End With
 
         RaiseEvent sendCofGData(dataStruct)
+    End Sub
+    Private Sub mFSUIPC_sendPayloadData(ByVal value As FSUIPC_Structs.Struct7) Handles mFSUIPC.sendPayloadData
+
+        Dim dataStruct As New Sim_Structs.Struct7
+
+        dataStruct.payloadStationweight00 = value.payloadStationweight00
+        dataStruct.payloadStationweight01 = value.payloadStationweight01
+        dataStruct.payloadStationweight02 = value.payloadStationweight02
+        dataStruct.payloadStationweight03 = value.payloadStationweight03
+        dataStruct.payloadStationweight04 = value.payloadStationweight04
+        dataStruct.payloadStationweight05 = value.payloadStationweight05
+        dataStruct.payloadStationweight06 = value.payloadStationweight06
+        dataStruct.payloadStationweight07 = value.payloadStationweight07
+        dataStruct.payloadStationweight08 = value.payloadStationweight08
+        dataStruct.payloadStationweight09 = value.payloadStationweight09
+        dataStruct.payloadStationweight10 = value.payloadStationweight10
+        dataStruct.payloadStationweight11 = value.payloadStationweight11
+        dataStruct.payloadStationweight12 = value.payloadStationweight12
+        dataStruct.payloadStationweight13 = value.payloadStationweight13
+        dataStruct.payloadStationweight14 = value.payloadStationweight14
+        dataStruct.payloadStationweight15 = value.payloadStationweight15
+        dataStruct.payloadStationweight16 = value.payloadStationweight16
+        dataStruct.payloadStationweight17 = value.payloadStationweight17
+        dataStruct.payloadStationweight18 = value.payloadStationweight18
+        dataStruct.payloadStationweight19 = value.payloadStationweight19
+        dataStruct.payloadStationweight20 = value.payloadStationweight20
+        dataStruct.payloadStationweight21 = value.payloadStationweight21
+        dataStruct.payloadStationweight22 = value.payloadStationweight22
+        dataStruct.payloadStationweight23 = value.payloadStationweight23
+        dataStruct.payloadStationweight24 = value.payloadStationweight24
+        dataStruct.payloadStationweight25 = value.payloadStationweight25
+        dataStruct.payloadStationweight26 = value.payloadStationweight26
+        dataStruct.payloadStationweight27 = value.payloadStationweight27
+        dataStruct.payloadStationweight28 = value.payloadStationweight28
+        dataStruct.payloadStationweight29 = value.payloadStationweight29
+        dataStruct.payloadStationweight30 = value.payloadStationweight30
+        dataStruct.payloadStationweight31 = value.payloadStationweight31
+        dataStruct.payloadStationweight32 = value.payloadStationweight32
+        dataStruct.payloadStationweight33 = value.payloadStationweight33
+        dataStruct.payloadStationweight34 = value.payloadStationweight34
+        dataStruct.payloadStationweight35 = value.payloadStationweight35
+        dataStruct.payloadStationweight36 = value.payloadStationweight36
+        dataStruct.payloadStationweight37 = value.payloadStationweight37
+        dataStruct.payloadStationweight38 = value.payloadStationweight38
+        dataStruct.payloadStationweight39 = value.payloadStationweight39
+        dataStruct.payloadStationweight40 = value.payloadStationweight40
+        dataStruct.payloadStationweight41 = value.payloadStationweight41
+        dataStruct.payloadStationweight42 = value.payloadStationweight42
+        dataStruct.payloadStationweight43 = value.payloadStationweight43
+        dataStruct.payloadStationweight44 = value.payloadStationweight44
+        dataStruct.payloadStationweight45 = value.payloadStationweight45
+        dataStruct.payloadStationweight46 = value.payloadStationweight46
+        dataStruct.payloadStationweight47 = value.payloadStationweight47
+        dataStruct.payloadStationweight48 = value.payloadStationweight48
+        dataStruct.payloadStationweight49 = value.payloadStationweight49
+        dataStruct.payloadStationweight50 = value.payloadStationweight50
+        dataStruct.payloadStationweight51 = value.payloadStationweight51
+        dataStruct.payloadStationweight52 = value.payloadStationweight52
+        dataStruct.payloadStationweight53 = value.payloadStationweight53
+        dataStruct.payloadStationweight54 = value.payloadStationweight54
+        dataStruct.payloadStationweight55 = value.payloadStationweight55
+        dataStruct.payloadStationweight56 = value.payloadStationweight56
+        dataStruct.payloadStationweight57 = value.payloadStationweight57
+        dataStruct.payloadStationweight58 = value.payloadStationweight58
+        dataStruct.payloadStationweight59 = value.payloadStationweight59
+        dataStruct.payloadStationweight60 = value.payloadStationweight60
+
+        RaiseEvent sendPayloadData(dataStruct)
     End Sub
     ''' <summary>
     ''' This handler is empty, so sendWeatherData is raised only from the SimConnect handler.
