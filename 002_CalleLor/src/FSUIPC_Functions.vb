@@ -52,7 +52,7 @@ Public Class FSUIPC_Functions
             dwResult = FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_NOTOPEN
             Return False
         End If
-        PutInteger(length, 0)
+        PutInteger(0, length)
         FSUIPC_Declares.CopyToView(FSUIPC_Data.m_pView, FSUIPC_Data.IPC, length + 4)
         FSUIPC_Data.m_pNext = FSUIPC_Data.m_pView
         If FSUIPC_Declares.SendMessageTimeout(FSUIPC_Data.m_hWnd, FSUIPC_Data.m_msg, FSUIPC_Data.m_atom, 0, 2, 2000, answer) = 0 Then
