@@ -32,7 +32,7 @@ Public Class ParserRuleTests
     Sub TheGeneralParserGivesNoDataForAMissingField()
         Parse("Some Plane", "Engines\n1 x O-360")
         Assert.Equal("No Data", DraroFen_AircraftProps.Service_Ceiling_Ft)
-        Assert.Equal("Other", DraroFen_AircraftProps.Cabin_Type)
+        Assert.Equal("No Data", DraroFen_AircraftProps.Maximum_Range_Nm)
     End Sub
 
     <Fact>

@@ -174,7 +174,7 @@ Namespace Microsoft.FlightSimulator.SimConnect
         ''' </summary>
         Public Sub SetDataOnSimObject(ByVal DefineID As [Enum], ByVal ObjectID As UInteger, ByVal Flags As SIMCONNECT_DATA_SET_FLAG, ByVal pDataSet As Object)
             Dim definition = mDefinitions(Convert.ToInt32(DefineID))
-            Dim fields() As FieldInfo = pDataSet.GetType.GetFields(BindingFlags.Public Or BindingFlags.Instance)
+            Dim fields() As FieldInfo = FieldsOf(pDataSet.GetType)
             For i As Integer = 0 To Math.Min(definition.Count, fields.Length) - 1
                 SimVariables(definition(i).Key) = fields(i).GetValue(pDataSet)
             Next
@@ -267,9 +267,10 @@ Namespace Microsoft.FlightSimulator.SimConnect
         ''' its field at the default.
         ''' </summary>
         Private Function ReadStruct(ByVal defineID As Integer) As Object
-            Dim result As Object = Activator.CreateInstance(mStructs(defineID))
+            ' Held as ValueType, not Object, so Visual Basic passes this box itself, not a copy, to SetValue.
+            Dim result As ValueType = CType(Activator.CreateInstance(mStructs(defineID)), ValueType)
             Dim definition = mDefinitions(defineID)
-            Dim fields() As FieldInfo = result.GetType.GetFields(BindingFlags.Public Or BindingFlags.Instance)
+            Dim fields() As FieldInfo = FieldsOf(result.GetType)
             For i As Integer = 0 To Math.Min(definition.Count, fields.Length) - 1
                 If SimVariables.ContainsKey(definition(i).Key) Then
                     Dim value As Object = SimVariables(definition(i).Key)
@@ -284,6 +285,15 @@ Namespace Microsoft.FlightSimulator.SimConnect
                 End If
             Next
             Return result
+        End Function
+
+        ''' <summary>
+        ''' The structure's fields in declaration order.
+        ''' </summary>
+        Private Shared Function FieldsOf(ByVal structType As Type) As FieldInfo()
+            Dim fields() As FieldInfo = structType.GetFields(BindingFlags.Public Or BindingFlags.Instance)
+            Array.Sort(fields, Function(a, b) a.MetadataToken.CompareTo(b.MetadataToken))
+            Return fields
         End Function
 
         Private Function NearestStation(ByVal lat As Single, ByVal lon As Single) As String
