@@ -15,11 +15,6 @@ Public Module FSUIPC_Declares
     ''' version &amp;HFADE0009 at &amp;H3308; every other byte is what the caller or a write set.
     ''' </summary>
     Public SimMemory(65535) As Byte
-    Public ReadOnly Property SimRunning As Boolean
-        Get
-            Return mRunning
-        End Get
-    End Property
 
     Private Const SIM_WINDOW As Integer = &H10001
     Private mRunning As Boolean
