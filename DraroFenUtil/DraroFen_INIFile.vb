@@ -22,8 +22,8 @@ Public Class DraroFen_INIFile
         If Not File.Exists(fileName) Then Return Nothing
         For Each line In File.ReadAllLines(fileName)
             line = line.Trim
-            If line.StartsWith("[") And line.Contains("]") Then
-                inSection = String.Equals(line.Substring(1, line.IndexOf("]") - 1).Trim, section, StringComparison.OrdinalIgnoreCase)
+            If SectionName(line) IsNot Nothing Then
+                inSection = String.Equals(SectionName(line), section, StringComparison.OrdinalIgnoreCase)
             ElseIf inSection Then
                 pos = line.IndexOf("=")
                 If pos > 0 AndAlso String.Equals(line.Substring(0, pos).Trim, key, StringComparison.OrdinalIgnoreCase) Then
@@ -51,14 +51,17 @@ Public Class DraroFen_INIFile
         Dim line As String
         If Not File.Exists(fileName) Then Return Nothing
         For Each line In File.ReadAllLines(fileName)
-            line = line.Trim
-            If line.StartsWith("[") And line.Contains("]") Then
-                If String.Equals(line.Substring(1, line.IndexOf("]") - 1).Trim, section, StringComparison.OrdinalIgnoreCase) Then
-                    Return line.Substring(1, line.IndexOf("]") - 1).Trim
-                End If
-            End If
+            If String.Equals(SectionName(line.Trim), section, StringComparison.OrdinalIgnoreCase) Then Return SectionName(line.Trim)
         Next
         Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The name inside a "[section]" line, or Nothing for any other line.
+    ''' </summary>
+    Private Shared Function SectionName(ByVal line As String) As String
+        If Not (line.StartsWith("[") And line.Contains("]")) Then Return Nothing
+        Return line.Substring(1, line.IndexOf("]") - 1).Trim
     End Function
 
     ''' <summary>
