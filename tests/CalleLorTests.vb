@@ -139,6 +139,12 @@ Public Class CalleLorTests
         fsuipc.Connect()
         Assert.True(Pump(Function() connected.Contains(True)))
 
+        ' The simulator still runs after a close, and a new link polls it again.
+        fsuipc.FSUIPC_Close()
+        general = Nothing
+        fsuipc.Connect()
+        Assert.True(Pump(Function() general.title = "Test Jet"), String.Join("|", messages))
+
         FSUIPC_Declares.StopSimulator()
 
         Assert.True(Pump(Function() FSUIPC_Data.m_pView = 0))

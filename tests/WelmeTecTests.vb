@@ -174,5 +174,13 @@ Public Class WelmeTecTests
         Assert.Equal({True, False}, connected)
         fsx.closeConnection()
         fsx.closeConnection()
+
+        ' A new connection to the restarted simulator registers the payload stations again.
+        SimConnect.StartSimulator()
+        SimConnect.SimVariables("PAYLOAD STATION COUNT") = 1
+        SimConnect.SimVariables("PAYLOAD STATION WEIGHT:1") = 90
+        payloads = 0
+        Connect()
+        Assert.Equal(90.0F, payload.payloadStationweight00)
     End Sub
 End Class

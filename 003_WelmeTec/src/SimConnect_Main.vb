@@ -160,6 +160,7 @@ Public Class SimConnect_Main
             ' Dispose serves the same purpose as SimConnect_Close()
             fsx_simconnect.Dispose()
             fsx_simconnect = Nothing
+            stationsRegsitered = False
             RaiseEvent sendSimconnectMessage("Sim Msg: Connection closed")
             If mConnected = True Then
                 mConnected = False

@@ -12,7 +12,8 @@ Public Module FSUIPC_Declares
 
     ''' <summary>
     ''' The simulator's offsets. StartSimulator puts FSUIPC's version at &amp;H3304 and the FS
-    ''' version &amp;HFADE0009 at &amp;H3308; every other byte is what the caller or a write set.
+    ''' version &amp;HFADE0009 at &amp;H3308, which no write changes; every other byte is what the caller
+    ''' or a write set.
     ''' </summary>
     Public SimMemory(65535) As Byte
 
@@ -129,7 +130,10 @@ Public Module FSUIPC_Declares
                     Array.Copy(SimMemory, offset, block, pos + 16, size)
                     pos += 16 + size
                 Case 2
-                    Array.Copy(block, pos + 12, SimMemory, offset, size)
+                    ' FSUIPC keeps its own version fields: a client's write there changes nothing.
+                    For i As Integer = 0 To size - 1
+                        If offset + i < &H3304 Or offset + i > &H330B Then SimMemory(offset + i) = block(pos + 12 + i)
+                    Next
                     pos += 12 + size
                 Case Else
                     Exit Do
