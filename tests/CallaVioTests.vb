@@ -76,11 +76,28 @@ Public Class CallaVioTests
         File.WriteAllText(Path.Combine(fsFolder, "Full Air", "testjet.air"), "air data")
         MakeAircraft("Empty Air")
         File.WriteAllText(Path.Combine(fsFolder, "Empty Air", "testjet.air"), "")
+        MakeAircraft("No Air")
 
         Dim listed() As String = DraroFen_Import_Aircraft.DraroFenImportAircraft(database, "FS9", fsFolder, database, Nothing, "", True)
 
         Assert.Contains("Full Air", listed)
         Assert.DoesNotContain("Empty Air", listed)
+        Assert.DoesNotContain("No Air", listed)
+    End Sub
+
+    <Fact>
+    Sub ABadNumberStillStoresTheAircraftsOwnPathAndSleepFlag()
+        MakeAircraft("My Jet")
+        DraroFen_Import_Aircraft.GetAircraftDetails(fsFolder, database, "My Jet", "FSX")
+        MakeAircraft("Bad Speed", "aircraft.sleep")
+        Dim sleeping As String = Path.Combine(fsFolder, "Bad Speed", "aircraft.sleep")
+        File.WriteAllText(sleeping, File.ReadAllText(sleeping).Replace("cruise_speed=450", "cruise_speed=fast"))
+
+        DraroFen_Import_Aircraft.GetAircraftDetails(fsFolder, database, "Bad Speed", "FSX")
+
+        Dim config As String = Path.Combine(Stored("Bad Speed"), "aircraft.cfg")
+        Assert.EndsWith("Bad Speed", DraroFen_INIFile.ReadIni(config, "Aircraft Details", "FS_Aircraft_Path"))
+        Assert.Equal("True", DraroFen_INIFile.ReadIni(config, "Aircraft Details", "Sleeping"))
     End Sub
 
     <Fact>

@@ -53,7 +53,7 @@ Public Class Aircraft_RealAir_SF_260
     End Sub
 
     Private Shared Sub GetMaximumRange()
-        DraroFen_AircraftProps.Maximum_Range_Nm = "1,090"
+        DraroFen_AircraftProps.Maximum_Range_Nm = "1,107"
         DraroFen_AircraftProps.Maximum_Range_Km = "2,050"
         DraroFen_AircraftProps.Maximum_Range_Mi = "1,274"
     End Sub

@@ -44,14 +44,16 @@ Public Class DraroFen_Import_Aircraft
                         End If
                         If drarofenConfigExists Then
                             ' On FS9, the sim key of fltsim.1 names the .air file checked by
-                            ' ReadAirFile. On other versions, only a folder that has a panel
-                            ' subfolder is listed. A folder is listed only when goodAircraft ends
-                            ' up False.
+                            ' ReadAirFile; a folder without that file is not listed. On other
+                            ' versions, only a folder that has a panel subfolder is listed. A
+                            ' folder is listed only when goodAircraft ends up False.
                             If fsVersion = "FS9" Then
                                 Dim airFolderName As String
                                 airFolderName = ReadIni(tmpDir.FullName & "\" & configName, "fltsim.1", "sim", False)
                                 If File.Exists(tmpDir.FullName & "\" & airFolderName & ".air") Then
                                     goodAircraft = ReadAirFile(tmpDir.FullName & "\" & airFolderName & ".air")
+                                Else
+                                    goodAircraft = True
                                 End If
                             Else
                                 If Directory.Exists(tmpDir.FullName & "\panel") Then
@@ -395,9 +397,15 @@ Public Class DraroFen_Import_Aircraft
     End Sub
     ''' <summary>
     ''' Any failure, such as a missing key or a non-numeric value, ends this sub quietly. Properties
-    ''' after that point keep their previous values.
+    ''' after that point keep their previous values, but the path, date stamp and sleep flag are
+    ''' set first, so they always belong to this aircraft.
     ''' </summary>
     Private Shared Sub PopBaseAircraftSettings(ByVal configName As String)
+        DraroFen_AircraftProps.FS_Aircraft_Path = FSAircraftPath
+        ' This stamp is written with the local culture's date format.
+        ' CheckAgainstExistingAircraft parses it back, falling back to swapping day and month.
+        DraroFen_AircraftProps.Config_Date_Stamp = File.GetLastWriteTime(FSAircraftPath & "\" & configName).ToString
+        DraroFen_AircraftProps.Sleeping = IIf(configName.EndsWith(".sleep"), True, False)
         Try
             DraroFen_AircraftProps.Flaps_Up_Stall_Speed = CSng(FixRegionalDecimal(ReadIni(FSAircraftPath & "\" & configName, "Reference Speeds",
                                 "flaps_up_stall_speed")))
@@ -424,7 +432,6 @@ Public Class DraroFen_Import_Aircraft
             Else
                 GetNumEngines(configName)
             End If
-            DraroFen_AircraftProps.FS_Aircraft_Path = FSAircraftPath
             ' Any custom cabin name already in the database file is kept. A missing or empty name
             ' becomes "None".
             If File.Exists(CallaVioPath & airplane & "\aircraft.cfg") Then
@@ -434,10 +441,6 @@ Public Class DraroFen_Import_Aircraft
             If DraroFen_AircraftProps.Cust_Cabin_File_Name Is Nothing Or DraroFen_AircraftProps.Cust_Cabin_File_Name = "" Then
                 DraroFen_AircraftProps.Cust_Cabin_File_Name = "None"
             End If
-            ' This stamp is written with the local culture's date format.
-            ' CheckAgainstExistingAircraft parses it back, falling back to swapping day and month.
-            DraroFen_AircraftProps.Config_Date_Stamp = File.GetLastWriteTime(FSAircraftPath & "\" & configName).ToString
-            DraroFen_AircraftProps.Sleeping = IIf(configName.EndsWith(".sleep"), True, False)
         Catch ex As Exception
         End Try
     End Sub

@@ -34,10 +34,10 @@ Public Class FS9_PMDG1900
         If perfData Is Nothing = False Then
             ' The first line that contains "engine" anywhere wins, and later matches are ignored.
             ' The value is the whole following line, untrimmed and not passed through
-            ' removeQuotes, so the label must not be the last line.
+            ' removeQuotes. A label on the last line is its own value.
             For i As Integer = 0 To perfData.Length - 1
                 If InStr(perfData(i).Trim.ToLower, "engine", CompareMethod.Text) > 0 Then
-                    DraroFen_AircraftProps.Engines = perfData(i + 1)
+                    DraroFen_AircraftProps.Engines = If(i = perfData.Length - 1, perfData(i), perfData(i + 1))
                     processed = True
                     Exit For
                 End If
@@ -53,9 +53,9 @@ Public Class FS9_PMDG1900
         If perfData Is Nothing = False Then
             For i As Integer = 0 To perfData.Length - 1
                 If InStr(perfData(i).Trim.ToLower, "service ceiling", CompareMethod.Text) > 0 Then
-                    ' The value is read from the next line, so the label must not be the last
-                    ' line. Height and useful load instead fall back to the label line itself.
-                    Dim data As String = DraroFenUtil.DraroFen_String_Methods.removeQuotes(perfData(i + 1))
+                    ' The value is read from the next line. As with height and useful load, a
+                    ' label on the last line is parsed from the label line itself.
+                    Dim data As String = DraroFenUtil.DraroFen_String_Methods.removeQuotes(If(i = perfData.Length - 1, perfData(i), perfData(i + 1)))
                     Dim dataSpl() As String = data.Trim.Split(vbTab)
                     If dataSpl Is Nothing = False Then
                         For j As Integer = 0 To dataSpl.Length - 1
@@ -95,7 +95,7 @@ Public Class FS9_PMDG1900
                 ' Either label is accepted, and the first line containing one of them is used.
                 If InStr(perfData(i).Trim.ToLower, "maximum range", CompareMethod.Text) > 0 Or _
                 InStr(perfData(i).Trim.ToLower, "range with maximum cargo payload", CompareMethod.Text) > 0 Then
-                    Dim data As String = DraroFenUtil.DraroFen_String_Methods.removeQuotes(perfData(i + 1))
+                    Dim data As String = DraroFenUtil.DraroFen_String_Methods.removeQuotes(If(i = perfData.Length - 1, perfData(i), perfData(i + 1)))
                     Dim dataSpl() As String = data.Split(vbTab)
                     If dataSpl Is Nothing = False Then
                         For j As Integer = 0 To dataSpl.Length - 1
@@ -156,13 +156,12 @@ Public Class FS9_PMDG1900
                 ' Any line containing "fuel" counts as the label, so the first such line decides
                 ' which value line is parsed.
                 If InStr(perfData(i).Trim.ToLower, "fuel", CompareMethod.Text) > 0 Then
-                    Dim data As String = DraroFenUtil.DraroFen_String_Methods.removeQuotes(perfData(i + 1))
+                    Dim data As String = DraroFenUtil.DraroFen_String_Methods.removeQuotes(If(i = perfData.Length - 1, perfData(i), perfData(i + 1)))
                     Dim dataSpl() As String = data.Split(vbTab)
                     If dataSpl Is Nothing = False Then
                         For j As Integer = 0 To dataSpl.Length - 1
-                            ' "al" catches "gal". "lb" and "kg" need the token to end exactly so;
-                            ' "lbs" or "kgs" fall through to the single-letter test below and are
-                            ' not stored.
+                            ' "al" catches "gal", and "bs" and "gs" catch "lbs" and "kgs" beside "lb"
+                            ' and "kg".
                             Select Case Right(dataSpl(j).Trim, 2).ToLower
                                 Case "al"
                                     If (IsNumeric(Left(dataSpl(j), 1))) = False Then
@@ -172,7 +171,7 @@ Public Class FS9_PMDG1900
                                         DraroFen_AircraftProps.Fuel_Capacity_Gal = dataSpl(j).Trim
                                         processedFt = True
                                     End If
-                                Case "lb"
+                                Case "lb", "bs"
                                     If (IsNumeric(Left(dataSpl(j), 1))) = False Then
                                         DraroFen_AircraftProps.Fuel_Capacity_Lbs = dataSpl(j).Remove(0, 1).Trim
                                         processedLbs = True
@@ -180,7 +179,7 @@ Public Class FS9_PMDG1900
                                         DraroFen_AircraftProps.Fuel_Capacity_Lbs = dataSpl(j).Trim
                                         processedLbs = True
                                     End If
-                                Case "kg"
+                                Case "kg", "gs"
                                     If (IsNumeric(Left(dataSpl(j), 1))) = False Then
                                         DraroFen_AircraftProps.Fuel_Capacity_Kgs = dataSpl(j).Remove(0, 1).Trim
                                         processedKgs = True
@@ -230,7 +229,7 @@ Public Class FS9_PMDG1900
         If perfData Is Nothing = False Then
             For i As Integer = 0 To perfData.Length - 1
                 If InStr(perfData(i).Trim.ToLower, "length", CompareMethod.Text) > 0 Then
-                    Dim data As String = DraroFenUtil.DraroFen_String_Methods.removeQuotes(perfData(i + 1))
+                    Dim data As String = DraroFenUtil.DraroFen_String_Methods.removeQuotes(If(i = perfData.Length - 1, perfData(i), perfData(i + 1)))
                     Dim dataSpl() As String = data.Split(vbTab)
                     If dataSpl Is Nothing = False Then
                         For j As Integer = 0 To dataSpl.Length - 1
@@ -347,7 +346,7 @@ Public Class FS9_PMDG1900
                 ' Both spellings are accepted, and the first line containing either one is used.
                 If InStr(perfData(i).Trim.ToLower, "wingspan", CompareMethod.Text) > 0 Or _
                 InStr(perfData(i).Trim.ToLower, "wing span", CompareMethod.Text) > 0 Then
-                    Dim data As String = DraroFenUtil.DraroFen_String_Methods.removeQuotes(perfData(i + 1))
+                    Dim data As String = DraroFenUtil.DraroFen_String_Methods.removeQuotes(If(i = perfData.Length - 1, perfData(i), perfData(i + 1)))
                     Dim dataSpl() As String = data.Split(vbTab)
                     If dataSpl Is Nothing = False Then
                         For j As Integer = 0 To dataSpl.Length - 1
@@ -397,9 +396,9 @@ Public Class FS9_PMDG1900
         If perfData Is Nothing = False Then
             For i As Integer = 0 To perfData.Length - 1
                 ' The seating value is the whole next line, trimmed, with no quote removal and no
-                ' unit split. The label must not be the last line.
+                ' unit split, or the label line itself when it is the last.
                 If InStr(perfData(i).Trim.ToLower, "seating", CompareMethod.Text) > 0 Then
-                    Dim data As String = perfData(i + 1).Trim
+                    Dim data As String = If(i = perfData.Length - 1, perfData(i), perfData(i + 1)).Trim
                     DraroFen_AircraftProps.Maximum_Seating = data
                     processed = True
                     Exit For
@@ -430,10 +429,9 @@ Public Class FS9_PMDG1900
                     If dataSpl Is Nothing = False Then
                         For j As Integer = 0 To dataSpl.Length - 1
                             ' Units come from the last two characters of the untrimmed token, so
-                            ' "lb" or "kg" must end the token exactly; "lbs" and "kgs" are not
-                            ' recognised.
+                            ' "lb" or "kg" (or "bs" and "gs" of "lbs" and "kgs") must end the token.
                             Select Case Right(dataSpl(j), 2).ToLower
-                                Case "lb"
+                                Case "lb", "bs"
                                     If (IsNumeric(Left(dataSpl(j), 1))) = False Then
                                         DraroFen_AircraftProps.Usefull_Load_Lbs = dataSpl(j).Remove(0, 1).Trim
                                         processedLb = True
@@ -441,7 +439,7 @@ Public Class FS9_PMDG1900
                                         DraroFen_AircraftProps.Usefull_Load_Lbs = dataSpl(j)
                                         processedLb = True
                                     End If
-                                Case "kg"
+                                Case "kg", "gs"
                                     If (IsNumeric(Left(dataSpl(j), 1))) = False Then
                                         DraroFen_AircraftProps.Usefull_Load_Kgs = dataSpl(j).Remove(0, 1).Trim
                                         processedKg = True

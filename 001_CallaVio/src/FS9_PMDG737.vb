@@ -60,16 +60,17 @@ Public Class FS9_PMDG737
                 DraroFen_AircraftProps.Fuel_Capacity_Lts = "26020"
                 ' Each unit is parsed from the string written on the line before, so these steps
                 ' must stay in this order, and each one uses the rounded value. For 26020 l: 26020
-                ' / 3.7862355 = 6872.26, then / 0.12002 = 57259.29, then / 2.2 = 26026.95.
+                ' / 3.7862355 = 6872.26, then × 6.7 lb of jet fuel a gallon = 46044.14, then / 2.2
+                ' = 20929.15.
                 ' Formatting and CDbl both use the current culture, so the round trip keeps its
                 ' decimal separator.
                 DraroFen_AircraftProps.Fuel_Capacity_Gal = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Lts) / 3.7862355).ToString("####0.00")
-                DraroFen_AircraftProps.Fuel_Capacity_Lbs = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Gal) / 0.12002).ToString("####0.00")
+                DraroFen_AircraftProps.Fuel_Capacity_Lbs = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Gal) * 6.7).ToString("####0.00")
                 DraroFen_AircraftProps.Fuel_Capacity_Kgs = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Lbs) / 2.2).ToString("####0.00")
             Case 900
                 DraroFen_AircraftProps.Fuel_Capacity_Lts = "29660"
                 DraroFen_AircraftProps.Fuel_Capacity_Gal = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Lts) / 3.7862355).ToString("####0.00")
-                DraroFen_AircraftProps.Fuel_Capacity_Lbs = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Gal) / 0.12002).ToString("####0.00")
+                DraroFen_AircraftProps.Fuel_Capacity_Lbs = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Gal) * 6.7).ToString("####0.00")
                 DraroFen_AircraftProps.Fuel_Capacity_Kgs = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Lbs) / 2.2).ToString("####0.00")
         End Select
     End Sub
@@ -104,9 +105,9 @@ Public Class FS9_PMDG737
             Case 700
                 DraroFen_AircraftProps.Maximum_Seating = "149"
             Case 800
-                DraroFen_AircraftProps.Maximum_Seating = "132"
+                DraroFen_AircraftProps.Maximum_Seating = "189"
             Case 900
-                DraroFen_AircraftProps.Maximum_Seating = "149"
+                DraroFen_AircraftProps.Maximum_Seating = "189"
         End Select
         DraroFen_AircraftProps.Cabin_Type = "Narrow-Body 3x3"
     End Sub

@@ -39,8 +39,8 @@ Public Class FS9_PSS757
             Dim i As Integer
             For i = 0 To perfData.Length - 1
                 ' ToLower plus CompareMethod.Text makes the label match case-insensitive. It
-                ' is a substring test, so any line containing the word matches.
-                If InStr(perfData(i).Trim.ToLower, "engines", CompareMethod.Text) > 0 Then
+                ' is a substring test, so any line containing the word and a colon matches.
+                If InStr(perfData(i).Trim.ToLower, "engines", CompareMethod.Text) > 0 And InStr(perfData(i), ":") > 0 Then
                     ' Engines takes the text after the first colon. Anything after a
                     ' second colon is dropped.
                     Dim temp() As String = perfData(i).Split(":")
@@ -254,7 +254,7 @@ Public Class FS9_PSS757
                     ' The value is read from the label line itself after its first seven
                     ' characters (as many as in "Length:"), so the label and value must share
                     ' a line.
-                    Dim targetStr As String = perfData(i).Remove(0, 7)
+                    Dim targetStr As String = Mid(perfData(i), 8)
                     If targetStr Is Nothing Then
                         Exit For
                     Else
@@ -308,9 +308,9 @@ Public Class FS9_PSS757
             Dim i As Integer
             For i = 0 To perfData.Length - 1
                 If InStr(perfData(i).Trim.ToLower, "height", CompareMethod.Text) > 0 Then
-                    ' Height is always read from the line after the label, with no last-line
-                    ' fallback as in the ceiling and fuel readers.
-                    Dim targetStr As String = perfData(i + 1)
+                    ' Height is read from the line after the label, or from the label line itself
+                    ' when it is the last, as in the ceiling and fuel readers.
+                    Dim targetStr As String = If(i = perfData.Length - 1, perfData(i), perfData(i + 1))
                     If targetStr Is Nothing Then
                         Exit For
                     Else
@@ -366,9 +366,9 @@ Public Class FS9_PSS757
             For i = 0 To perfData.Length - 1
                 If InStr(perfData(i).Trim.ToLower, "span", CompareMethod.Text) > 0 Or _
                     InStr(perfData(i).Trim.ToLower, "wing span", CompareMethod.Text) > 0 Then
-                    ' The first five characters of the label line are dropped and the value is
+                    ' The label line is cut after "span" and its separator, and the value is
                     ' read from the rest of that same line.
-                    Dim targetStr As String = perfData(i).Remove(0, 5) 'this contains the string with the following trailing characters: m in/english
+                    Dim targetStr As String = Mid(perfData(i), InStr(perfData(i), "span", CompareMethod.Text) + 5) 'this contains the string with the following trailing characters: m in/english
                     If targetStr Is Nothing Then
                         Exit For
                     Else
@@ -416,15 +416,17 @@ Public Class FS9_PSS757
             Dim i As Integer
             For i = 0 To perfData.Length - 1
                 ' Either label word starts the seating lookup. The count comes from the
-                ' following line.
+                ' following line, or from the label line itself when it is the last.
                 If InStr(perfData(i).Trim.ToLower, "seating", CompareMethod.Text) > 0 Or _
                     InStr(perfData(i).Trim.ToLower, "passenger", CompareMethod.Text) > 0 Then
-                    Dim tstr As String = perfData(i + 1).Trim
+                    Dim tstr As String = If(i = perfData.Length - 1, perfData(i), perfData(i + 1)).Trim
                     If tstr.Trim <> "" Then
                         ' The seat count is the text after the first colon of that following
-                        ' line.
+                        ' line, or the whole line when it has none.
                         Dim tmpStrTarget() As String = tstr.Split(":")
-                        If Not tmpStrTarget Is Nothing Then
+                        If tmpStrTarget.Length = 1 Then
+                            DraroFen_AircraftProps.Maximum_Seating = tstr
+                        Else
                             If tmpStrTarget(1) <> "" Then
                                 DraroFen_AircraftProps.Maximum_Seating = tmpStrTarget(1).Trim
                             Else

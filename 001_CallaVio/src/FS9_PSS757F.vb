@@ -59,9 +59,9 @@ Public Class FS9_PSS757F
         'Get the number of engines and engine type.
         If Not perfData Is Nothing Then
             For cnt As Integer = 0 To perfData.Length - 1
-                ' The first line containing "engines" anywhere wins. The text comparison ignores
+                ' The first line containing "engines" and a colon wins. The text comparison ignores
                 ' case.
-                If InStr(perfData(cnt).Trim.ToLower, "engines", CompareMethod.Text) > 0 Then
+                If InStr(perfData(cnt).Trim.ToLower, "engines", CompareMethod.Text) > 0 And InStr(perfData(cnt), ":") > 0 Then
                     Dim descit As String
 
                     Dim temp() As String = perfData(cnt).Split(":"c)
@@ -304,7 +304,7 @@ Public Class FS9_PSS757F
                     Dim tmpLength As String
                     ' Drops the first seven characters, as many as "Length:" has, so the line is
                     ' expected to begin with the label and one separator.
-                    tmpLength = perfData(cnt).Remove(0, 7)
+                    tmpLength = Mid(perfData(cnt), 8)
                     If tmpLength Is Nothing Then Exit For
                     ' The value is classified by its last character: "t" means feet, "m" means
                     ' meters. Only one of the two can be set per call, and the other is left as
@@ -367,10 +367,10 @@ Public Class FS9_PSS757F
             For cnt As Integer = 0 To perfData.Length - 1
                 If InStr(perfData(cnt).Trim.ToLower, "height", CompareMethod.Text) > 0 Then
                     Dim tmpHeight As String
-                    tmpHeight = perfData(cnt + 1)
+                    tmpHeight = If(cnt = perfData.Length - 1, perfData(cnt), perfData(cnt + 1))
                     If tmpHeight Is Nothing Then Exit For
-                    ' The height value is taken from the line after the label, not from the label
-                    ' line itself.
+                    ' The height value is taken from the line after the label, or from the label
+                    ' line itself when it is the last.
                     Select Case Right(tmpHeight.Trim, 1).ToLower
                         Case "t"
                             If IsNumeric(Left(tmpHeight, 1)) = False Then
@@ -437,9 +437,9 @@ Public Class FS9_PSS757F
                 InStr(perfData(cnt).Trim.ToLower, "wing span", CompareMethod.Text) > 0 Then
                     Dim tmpWingSpan As String
 
-                    ' Drops the first five characters, the length of "Span:", so the label is
-                    ' expected to lead the line.
-                    tmpWingSpan = perfData(cnt).Remove(0, 5)
+                    ' Drops the label up to "span" and one separator, so "Span:", "Wingspan:" and
+                    ' "Wing span:" all leave the value.
+                    tmpWingSpan = Mid(perfData(cnt), InStr(perfData(cnt), "span", CompareMethod.Text) + 5)
                     If tmpWingSpan Is Nothing Then Exit For
                     Select Case Right(tmpWingSpan.Trim, 1).ToLower
                         Case "t"

@@ -48,10 +48,10 @@ Public Class FS9_PSS777
 
         If Not perfData Is Nothing Then
             For i As Integer = 0 To perfData.Length - 1
-                ' The first line containing "engine" anywhere wins, and the whole next line is
-                ' stored as it is, without splitting or trimming.
+                ' The first line containing "engine" anywhere wins, and the whole next line (the
+                ' label line itself when it is the last) is stored as it is, untrimmed.
                 If InStr(perfData(i).Trim.ToLower, "engine", CompareMethod.Text) > 0 Then
-                    DraroFen_AircraftProps.Engines = perfData(i + 1)
+                    DraroFen_AircraftProps.Engines = If(i = perfData.Length - 1, perfData(i), perfData(i + 1))
 
                     success = True
                     Exit For
@@ -77,7 +77,7 @@ Public Class FS9_PSS777
                 If InStr(perfData(i).Trim.ToLower, "service ceiling", CompareMethod.Text) > 0 Then
                     Dim lineData As String
 
-                    lineData = DraroFenUtil.DraroFen_String_Methods.removeQuotes(perfData(i + 1))
+                    lineData = DraroFenUtil.DraroFen_String_Methods.removeQuotes(If(i = perfData.Length - 1, perfData(i), perfData(i + 1)))
                     ' This line is trimmed before the tab split, so empty tokens at either end are
                     ' dropped; the other Get methods split the untrimmed line.
                     stringParse = lineData.Trim.Split(vbTab)
@@ -131,7 +131,7 @@ Public Class FS9_PSS777
                 If InStr(perfData(i).Trim.ToLower, "maximum range", CompareMethod.Text) > 0 Then
                     Dim lineData As String
 
-                    lineData = DraroFenUtil.DraroFen_String_Methods.removeQuotes(perfData(i + 1))
+                    lineData = DraroFenUtil.DraroFen_String_Methods.removeQuotes(If(i = perfData.Length - 1, perfData(i), perfData(i + 1)))
                     stringParse = lineData.Split(vbTab)
 
                     If Not stringParse Is Nothing Then
@@ -533,11 +533,13 @@ Public Class FS9_PSS777
                    InStr(perfData(i).Trim.ToLower, "passenger", CompareMethod.Text) > 0 Then
                     Dim tmpString As String
 
-                    tmpString = perfData(i + 1).Trim
+                    tmpString = If(i = perfData.Length - 1, perfData(i), perfData(i + 1)).Trim
 
                     If tmpString.Trim <> "" Then
                         stringParse1 = tmpString.Split(":")
-                        If Not stringParse1 Is Nothing Then
+                        If stringParse1.Length = 1 Then
+                            DraroFen_AircraftProps.Maximum_Seating = tmpString.Split(" ")(0)
+                        Else
                             If stringParse1(1) <> "" Then
                                 ' Only the first space-separated word after the first colon is
                                 ' kept, so "Max: 550 passengers" gives "550".

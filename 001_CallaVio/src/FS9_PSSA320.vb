@@ -57,9 +57,9 @@ Public Class FS9_PSSA320
 
         If Not perfData Is Nothing Then
             For f As Integer = 0 To perfData.Length - 1
-                ' Only the first line mentioning "power" is read. It needs at least one ':'
-                ' because the value is taken from the second piece.
-                If InStr(perfData(f).Trim.ToLower, "power", CompareMethod.Text) > 0 Then
+                ' Only the first line mentioning "power" with at least one ':' is read, since
+                ' the value is taken from the second piece.
+                If InStr(perfData(f).Trim.ToLower, "power", CompareMethod.Text) > 0 And InStr(perfData(f), ":") > 0 Then
                     Dim tmpArray() As String = perfData(f).Trim.Split(":"c)
                     If Not tmpArray Is Nothing Then
                         tmpArray(tmpArray.Length - 1) = DraroFenUtil.DraroFen_String_Methods.InsertColonDelim(tmpArray(tmpArray.Length - 1), "or")
@@ -225,8 +225,8 @@ Public Class FS9_PSSA320
 
                     If tmpArray Is Nothing Then Exit For
                     For f As Integer = 0 To tmpArray.Length - 1
-                        ' Endings are exact, so "lbs" and "kgs" end in "bs" and "gs" and are
-                        ' skipped. Testing "al" before the one-letter "l" keeps gallons from being
+                        ' "lbs" and "kgs" end in "bs" and "gs", so those endings are taken too.
+                        ' Testing "al" before the one-letter "l" keeps gallons from being
                         ' stored as litres.
                         Select Case Right(tmpArray(f), 2).ToLower
                             Case "al"
@@ -237,7 +237,7 @@ Public Class FS9_PSSA320
                                     DraroFen_AircraftProps.Fuel_Capacity_Gal = tmpArray(f)
                                     gotitGal = True
                                 End If
-                            Case "lb"
+                            Case "lb", "bs"
                                 If Not IsNumeric(Left(tmpArray(f), 1)) Then
                                     DraroFen_AircraftProps.Fuel_Capacity_Lbs = tmpArray(f).Remove(0, 1).Trim
                                     gotitLbs = True
@@ -245,7 +245,7 @@ Public Class FS9_PSSA320
                                     DraroFen_AircraftProps.Fuel_Capacity_Lbs = tmpArray(f)
                                     gotitLbs = True
                                 End If
-                            Case "kg"
+                            Case "kg", "gs"
                                 If Not IsNumeric(Left(tmpArray(f), 1)) Then
                                     DraroFen_AircraftProps.Fuel_Capacity_Kgs = tmpArray(f).Remove(0, 1).Trim
                                     gotitKgs = True
@@ -297,9 +297,10 @@ Public Class FS9_PSSA320
 
                     If tmpArray Is Nothing Then Exit For
                     For f As Integer = 0 To tmpArray.Length - 1
-                        ' An ending of 't' or 'm' sets feet or metres. Mixed forms such as "123 ft
-                        ' 3 in" end in 'n' and are caught by the "ft" test in Case Else.
-                        Select Case Right(tmpArray(f), 1).ToLower
+                        ' An ending of 't' or 'm', trailing spaces aside, sets feet or metres.
+                        ' Mixed forms such as "123 ft 3 in" end in 'n' and are caught by the "ft"
+                        ' test in Case Else.
+                        Select Case Right(tmpArray(f).Trim, 1).ToLower
 
                             Case "t"
                                 If Not IsNumeric(Left(tmpArray(f), 1)) Then

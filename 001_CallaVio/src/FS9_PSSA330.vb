@@ -76,15 +76,15 @@ Public Class FS9_PSSA330
                 ' Pounds are the kg figure × 2.20462, e.g. 85000 kg ≈ 187392.92 lb.
                 DraroFen_AircraftProps.Fuel_Capacity_Lbs = (187392.9227).ToString
                 DraroFen_AircraftProps.Fuel_Capacity_Kgs = "85000"
-                ' Gallons are pounds × 0.12002 and litres are gallons × 3.7862355, so Lbs must be
-                ' set before Gal and Gal before Lts. For 187392.92 lb this gives about 22490.9 gal
-                ' and 85156 L.
-                DraroFen_AircraftProps.Fuel_Capacity_Gal = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Lbs) * 0.12002).ToString
+                ' Gallons are pounds / 6.7, the pounds in a gallon of jet fuel, and litres are
+                ' gallons × 3.7862355, so Lbs must be set before Gal and Gal before Lts. For
+                ' 187392.92 lb this gives about 27969.1 gal and 105898 L.
+                DraroFen_AircraftProps.Fuel_Capacity_Gal = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Lbs) / 6.7).ToString
                 DraroFen_AircraftProps.Fuel_Capacity_Lts = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Gal) * 3.7862355).ToString
             Case 300
                 DraroFen_AircraftProps.Fuel_Capacity_Lbs = (173089.33114144).ToString
                 DraroFen_AircraftProps.Fuel_Capacity_Kgs = "78512"
-                DraroFen_AircraftProps.Fuel_Capacity_Gal = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Lbs) * 0.12002).ToString
+                DraroFen_AircraftProps.Fuel_Capacity_Gal = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Lbs) / 6.7).ToString
                 DraroFen_AircraftProps.Fuel_Capacity_Lts = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Gal) * 3.7862355).ToString
         End Select
     End Sub

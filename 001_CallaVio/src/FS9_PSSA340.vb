@@ -78,12 +78,12 @@ Public Class FS9_PSSA340
                 ' Each derived line parses the previous field's text back with CDbl, so the three
                 ' assignments must keep this order. ToString and CDbl both use the current
                 ' culture, so the round trip holds whatever the decimal separator.
-                DraroFen_AircraftProps.Fuel_Capacity_Gal = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Lbs) * 0.12002).ToString
+                DraroFen_AircraftProps.Fuel_Capacity_Gal = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Lbs) / 6.7).ToString
                 DraroFen_AircraftProps.Fuel_Capacity_Lts = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Gal) * 3.7862355).ToString
             Case 300
                 DraroFen_AircraftProps.Fuel_Capacity_Lbs = (251124.15339895998).ToString
                 DraroFen_AircraftProps.Fuel_Capacity_Kgs = "113908"
-                DraroFen_AircraftProps.Fuel_Capacity_Gal = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Lbs) * 0.12002).ToString
+                DraroFen_AircraftProps.Fuel_Capacity_Gal = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Lbs) / 6.7).ToString
                 DraroFen_AircraftProps.Fuel_Capacity_Lts = (CDbl(DraroFen_AircraftProps.Fuel_Capacity_Gal) * 3.7862355).ToString
         End Select
     End Sub

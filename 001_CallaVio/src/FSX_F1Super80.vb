@@ -81,15 +81,17 @@ Public Class FSX_F1Super80
                     ' lbs)".
                     temp1 = Replace(perfData(n), "(", ":")
                     temp = temp1.Trim.Split(":"c)
-                    If temp Is Nothing Then
+                    If temp.Length < 2 Then
                         Exit For
                     End If
                     DraroFen_AircraftProps.Fuel_Capacity_Gal = (temp(1).Trim())
                     Gal = True
                     ' Left drops the final character, here the closing parenthesis, so the pounds
                     ' value becomes " 6,700 lbs". It is not trimmed, so the leading space stays.
-                    DraroFen_AircraftProps.Fuel_Capacity_Lbs = Microsoft.VisualBasic.Left$(temp(2), temp(2).Length - 1)
-                    Lbs = True
+                    If temp.Length > 2 Then
+                        DraroFen_AircraftProps.Fuel_Capacity_Lbs = Microsoft.VisualBasic.Left$(temp(2), temp(2).Length - 1)
+                        Lbs = True
+                    End If
 
                     Exit For
                 End If
@@ -117,7 +119,7 @@ Public Class FSX_F1Super80
                 ' containing "length". The metre field always ends as "No Data".
                 If InStr(perfData(n).Trim.ToLower, "length", CompareMethod.Text) > 0 Then
                     temp = perfData(n).Split(":"c)
-                    If temp Is Nothing Then
+                    If temp.Length < 2 Then
                         Exit For
                     End If
                     DraroFen_AircraftProps.Length_Ft = (temp(1))
@@ -148,7 +150,7 @@ Public Class FSX_F1Super80
             For n = 0 To perfData.Length - 1
                 If InStr(perfData(n).Trim.ToLower, "wingspan", CompareMethod.Text) > 0 Or InStr(perfData(n).Trim.ToLower, "wing span", CompareMethod.Text) > 0 Then
                     temp = perfData(n).Split(":"c)
-                    If temp Is Nothing Then
+                    If temp.Length < 2 Then
                         Exit For
                     End If
                     DraroFen_AircraftProps.Wingspan_Ft = (temp(1))

@@ -45,9 +45,9 @@ Public Class FSX_Flight1Atr
             Dim n As Integer
             Dim temp() As String
             For n = 0 To perfData.Length - 1
-                ' The first line containing "engine" wins. The stored value is the untrimmed text
-                ' between the first and second colon.
-                If InStr(perfData(n).Trim.ToLower, "engine", CompareMethod.Text) > 0 Then
+                ' The first line containing "engine" and a colon wins. The stored value is the
+                ' untrimmed text between the first and second colon.
+                If InStr(perfData(n).Trim.ToLower, "engine", CompareMethod.Text) > 0 And InStr(perfData(n), ":") > 0 Then
                     temp = perfData(n).Split(":"c)
                     DraroFen_AircraftProps.Engines = (temp(1))
                     Engines = True
@@ -115,8 +115,9 @@ Public Class FSX_Flight1Atr
             Dim results As String
             For n = 0 To perfData.Length - 1
                 ' The line is split on single spaces. A token ending in "t" is taken as feet and
-                ' one ending in "m" as metres, each joined to the token before it without a space.
-                ' For example, "Length: 27.17 m 89 ft" gives "27.17m" and "89ft".
+                ' one ending in "m" as metres, each joined to the token before it without a space,
+                ' so the first token is never a unit. For example, "Length: 27.17 m 89 ft" gives
+                ' "27.17m" and "89ft".
                 If InStr(perfData(n).Trim.ToLower, "length", CompareMethod.Text) > 0 Then
                     results = perfData(n)
                     temp = results.Split(" "c)
@@ -124,7 +125,7 @@ Public Class FSX_Flight1Atr
                         Exit For
                     End If
                     Dim x As Integer
-                    For x = 0 To temp.Length - 1
+                    For x = 1 To temp.Length - 1
                         Dim unit As String = Microsoft.VisualBasic.Right(temp(x), 1).ToLower
 
                         ' A later token with the same final letter overwrites the earlier value,
@@ -162,7 +163,7 @@ Public Class FSX_Flight1Atr
                         Exit For
                     End If
                     Dim x As Integer
-                    For x = 0 To temp.Length - 1
+                    For x = 1 To temp.Length - 1
                         Dim unit As String = Microsoft.VisualBasic.Right(temp(x), 1).ToLower
 
                         Select Case unit
@@ -199,7 +200,7 @@ Public Class FSX_Flight1Atr
                         Exit For
                     End If
                     Dim x As Integer
-                    For x = 0 To temp.Length - 1
+                    For x = 1 To temp.Length - 1
                         Dim unit As String = Microsoft.VisualBasic.Right(temp(x), 1).ToLower
 
                         Select Case unit
@@ -227,8 +228,8 @@ Public Class FSX_Flight1Atr
             Dim results As String
             For n = 0 To perfData.Length - 1
                 ' Seating is the text after the first colon of the first trimmed line containing
-                ' "passengers".
-                If InStr(perfData(n).Trim.ToLower, "passengers", CompareMethod.Text) > 0 Then
+                ' "passengers" and a colon.
+                If InStr(perfData(n).Trim.ToLower, "passengers", CompareMethod.Text) > 0 And InStr(perfData(n), ":") > 0 Then
                     results = perfData(n).Trim()
                     temp = results.Split(":"c)
                     DraroFen_AircraftProps.Maximum_Seating = (temp(1))

@@ -54,7 +54,7 @@ Public Class FSX_LevelD767
                 If InStr(perfData(n).Trim.ToLower, "power", CompareMethod.Text) > 0 Then
                     temp = perfData(n).Trim.Split(":"c)
 
-                    If temp IsNot Nothing Then
+                    If temp.Length > 1 Then
                         temp(1) = DraroFenUtil.DraroFen_String_Methods.InsertColonDelim(temp(1), "or")
 
                         DraroFen_AircraftProps.Engines = (temp(1))
@@ -67,6 +67,7 @@ Public Class FSX_LevelD767
                 End If
             Next
         End If
+        If Engines = False Then DraroFen_AircraftProps.Engines = "No Data"
     End Sub
 
     Private Shared Sub GetServiceCeiling(ByVal perfData() As String)

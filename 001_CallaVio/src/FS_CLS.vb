@@ -100,11 +100,11 @@ Public Class FS_CLS
                         tmpData = perfData(ctr).Trim().Split(New [Char]() {":"c})
                         If tmpData Is Nothing Then Exit For
                         For cl = 0 To tmpData.Length - 1 Step 1
-                            ' The unit is taken from the last character of each piece, so "ft" is
-                            ' recognised by its "t" and metres by "m". A label piece such as
+                            ' The unit is taken from the last character of each trimmed piece, so
+                            ' "ft" is recognised by its "t" and metres by "m". A label piece such as
                             ' "Service Ceiling" ends in "g" and is ignored. A later piece with the
                             ' same unit overwrites an earlier one.
-                            unit = Strings.Right(tmpData(cl), 1).ToLower
+                            unit = Strings.Right(tmpData(cl).Trim, 1).ToLower
                             If unit = "t" Then
                                 DraroFen_AircraftProps.Service_Ceiling_Ft = tmpData(cl)
                                 foundFeet = True
@@ -231,7 +231,7 @@ Public Class FS_CLS
                             ' "gal" also ends in "l" and would otherwise be stored as litres. Only
                             ' a piece whose ending matches none of "al", "lb" or "kg" falls
                             ' through to the litres branch.
-                            unit = Strings.Right(tmpData(cl), 2).ToLower
+                            unit = Strings.Right(tmpData(cl).Trim, 2).ToLower
                             If unit = "al" Then
                                 If Not IsNumeric((Strings.Left(tmpData(cl), 1))) Then
                                     DraroFen_AircraftProps.Fuel_Capacity_Gal = tmpData(cl).Remove(0, 1).Trim
@@ -256,7 +256,7 @@ Public Class FS_CLS
                                     DraroFen_AircraftProps.Fuel_Capacity_Kgs = tmpData(cl)
                                     kgFound = True
                                 End If
-                            ElseIf Strings.Right(tmpData(cl), 1).ToLower = "l" Then
+                            ElseIf Strings.Right(tmpData(cl).Trim, 1).ToLower = "l" Then
                                 If Not IsNumeric((Strings.Left(tmpData(cl), 1))) Then
                                     DraroFen_AircraftProps.Fuel_Capacity_Lts = tmpData(cl).Remove(0, 1).Trim
                                     ltFound = True

@@ -412,8 +412,8 @@ Public Class FS_FeelThere
 					InStr(perfData(i).Trim.ToLower, "wing span", CompareMethod.Text) > 0 Then
 						tmpArray = perfData(i).Split(CChar(":"))
 						If IsNothing(tmpArray) Then Exit For
-						If tmpArray(2) IsNot Nothing Then
-							tmpArray2 = tmpArray(2).Split(CChar("("))
+						If tmpArray(1) IsNot Nothing Then
+							tmpArray2 = tmpArray(1).Split(CChar("("))
 						End If
 						For ii As Integer = 0 To tmpArray2.Length - 1
 							tmpArray2(ii) = DraroFen_String_Methods.removeCharactor(tmpArray2(ii), ")")

@@ -46,9 +46,9 @@ Public Class FS_PMDG744
         If Not perfData Is Nothing Then
 
             For i = 0 To perfData.Length - 1
-                ' The first line that mentions "engine" anywhere is taken, and the match ignores
-                ' case.
-                If InStr(perfData(i).Trim().ToLower(), "engine", CompareMethod.Text) > 0 Then
+                ' The first line that mentions "engine" anywhere and has a colon is taken, and the
+                ' match ignores case.
+                If InStr(perfData(i).Trim().ToLower(), "engine", CompareMethod.Text) > 0 And InStr(perfData(i), ":") > 0 Then
 
                     ' Split the string in two
                     Dim strSplitter() As String = perfData(i).Split(":")
@@ -185,7 +185,7 @@ Public Class FS_PMDG744
                                     galFlag = True
                                 End If
 
-                            Case "lb"
+                            Case "lb", "bs"
                                 If Not IsNumeric(Microsoft.VisualBasic.Left(strDelim(y), 1)) Then
                                     DraroFen_AircraftProps.Fuel_Capacity_Lbs = strDelim(y).Remove(0, 1).Trim()
                                     lbFlag = True
@@ -194,7 +194,7 @@ Public Class FS_PMDG744
                                     lbFlag = True
                                 End If
 
-                            Case "kg"
+                            Case "kg", "gs"
                                 If Not IsNumeric(Microsoft.VisualBasic.Left(strDelim(y), 1)) Then
                                     DraroFen_AircraftProps.Fuel_Capacity_Kgs = strDelim(y).Remove(0, 1).Trim()
                                     kgFlag = True
@@ -414,16 +414,16 @@ Public Class FS_PMDG744
 
         If Not perfData Is Nothing Then
             For i = 0 To perfData.Length - 1
-                ' The first line mentioning either seating or passengers is taken. The text after
-                ' its first colon becomes the seat count.
-                If InStr(perfData(i).Trim().ToLower(), "seating", CompareMethod.Text) > 0 Or InStr(perfData(i).Trim().ToLower(), "passenger", CompareMethod.Text) > 0 Then
+                ' The first line mentioning either seating or passengers with a colon is taken.
+                ' The text after its first colon becomes the seat count.
+                If (InStr(perfData(i).Trim().ToLower(), "seating", CompareMethod.Text) > 0 Or InStr(perfData(i).Trim().ToLower(), "passenger", CompareMethod.Text) > 0) And InStr(perfData(i), ":") > 0 Then
 
                     Dim tmpLocString As String = perfData(i).Trim
                     Dim strDelim() As String = tmpLocString.Split(":")
                     DraroFen_AircraftProps.Maximum_Seating = strDelim(1)
-                    ' The line after the match is appended with a space between. For example,
+                    ' The line after the match, if any, is appended with a space between. For example,
                     ' "Seating: 416" followed by "(3-class)" gives "416 (3-class)".
-                    DraroFen_AircraftProps.Maximum_Seating &= " " & perfData(i + 1)
+                    If i < perfData.Length - 1 Then DraroFen_AircraftProps.Maximum_Seating &= " " & perfData(i + 1)
                     psgFlag = True
                     Exit For
                 End If
