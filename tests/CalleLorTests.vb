@@ -66,6 +66,14 @@ Public Class CalleLorTests
         Poke(12024, BitConverter.GetBytes(0.3))
         Poke(&H13FC, BitConverter.GetBytes(2))
         Poke(&H1430, BitConverter.GetBytes(200.0))
+        ' Each field is followed by a set neighbour that a too-wide read would take in.
+        Poke(&H36C, {1, 1})
+        Poke(&H570, BitConverter.GetBytes(1000L * 65536 * 65536))
+        Poke(&H31E4, BitConverter.GetBytes(100 * 65536))
+        Poke(&H580, BitConverter.GetBytes(&HC0000000UI))
+        Poke(&H584, BitConverter.GetBytes(7))
+        Poke(&HE92, BitConverter.GetBytes(16384S))
+        Poke(&HE94, BitConverter.GetBytes(5S))
 
         fsuipc.Connect()
 
@@ -78,6 +86,10 @@ Public Class CalleLorTests
         Assert.True(engines.engine1Running)
         Assert.Equal(50, engines.engineThrottleLeverPosn4)
         Assert.Equal(45.0, environment.latitude, 6)
+        Assert.Equal(328.084, environment.altitudeAboveGround, 3)
+        Assert.Equal(270.0F, environment.heading)
+        Assert.Equal(90.0F, environment.windDirection)
+        Assert.True(instruments.stallWarning And instruments.overspeedWarning)
         Assert.Equal(0.25, controls.aileronDeflection)
         Assert.True(controls.gearRetractable)
         Assert.Equal(5, controls.numFlapSettings)
@@ -87,6 +99,23 @@ Public Class CalleLorTests
 
         Poke(&H840, BitConverter.GetBytes(1S))
         Assert.True(Pump(Function() crashed))
+    End Sub
+
+    <Fact>
+    Sub AnAircraftWithoutFlapsStillSendsItsControls()
+        Dim controls As FSUIPC_Structs.Struct6
+        Dim sent As Boolean
+        AddHandler fsuipc.sendControlData, Sub(value)
+                                               controls = value
+                                               sent = True
+                                           End Sub
+        Poke(15354, BitConverter.GetBytes(0S))
+
+        fsuipc.Connect()
+
+        Assert.True(Pump(Function() sent))
+        Assert.Equal(0, controls.numFlapSettings)
+        Assert.DoesNotContain("Sim Msg: Connection closed", messages)
     End Sub
 
     <Fact>
@@ -112,6 +141,7 @@ Public Class CalleLorTests
         Assert.Equal(100.0, BitConverter.ToDouble(FSUIPC_Declares.SimMemory, &H1400))
         Assert.Equal(200.0, BitConverter.ToDouble(FSUIPC_Declares.SimMemory, &H1430))
         Assert.Equal(300.0, BitConverter.ToDouble(FSUIPC_Declares.SimMemory, 12480))
+        Assert.Equal(300 / 32.174, BitConverter.ToDouble(FSUIPC_Declares.SimMemory, 12488), 6)
         Assert.Equal(1000.0 + 300 * 256, BitConverter.ToDouble(FSUIPC_Declares.SimMemory, 15356))
 
         fsuipc.RefreshPayloadData({50.0, 25.0}, 2, 0.0)

@@ -91,10 +91,9 @@ Public Class FSUIPC_Controls
                         If FSUIPC_Data.result = True Then
                             flapIncrements = value
                             ' Example: an increment of 4096 gives 16383 / 4096 + 1 = 4.9998, which
-                            ' CInt rounds to 5 settings. An increment of 0 makes the division
-                            ' infinite, CInt then throws OverflowException, and the Catch reports
-                            ' connectionClosed.
-                            FSUIPC_Data.mStruct6.numFlapSettings = CInt(16383 / flapIncrements + 1)
+                            ' CInt rounds to 5 settings. An increment of 0, as on an aircraft
+                            ' without flaps, gives 0 settings.
+                            FSUIPC_Data.mStruct6.numFlapSettings = If(flapIncrements = 0, 0, CInt(16383 / flapIncrements + 1))
                         End If
                     End If
                 End If

@@ -265,11 +265,11 @@ Public Class FSUIPC_Environment
         ' Render variables
         FSUIPC_Data.result = False
         FSUIPC_Data.dwFSReq = 0
-        FSUIPC_Data.dwOffset = 1392
-        FSUIPC_Data.dwSize = 8
+        FSUIPC_Data.dwOffset = 12772             ' Radio altitude 0x31E4
+        FSUIPC_Data.dwSize = 4
         FSUIPC_Data.token = 0
 
-        Dim value As Int64     ' declared here 20090927
+        Dim value As Int32
         Try
             If FSUIPC_Data.mFSUIPCFunctions IsNot Nothing Then
                 FSUIPC_Data.result = FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Read(FSUIPC_Data.dwOffset, FSUIPC_Data.dwSize, FSUIPC_Data.token, FSUIPC_Data.dwResult)
@@ -279,10 +279,10 @@ Public Class FSUIPC_Environment
                 If FSUIPC_Data.result Then
                     FSUIPC_Data.result = FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Get(FSUIPC_Data.token, value)
                 End If
-                ' Same metres * 2^32 scaling and feet conversion as requestAltitude.
+                ' Metres * 65536, converted to feet as in requestAltitude.
                 If FSUIPC_Data.result Then
                     'altitude above ground level
-                    FSUIPC_Data.mStruct5.altitudeAboveGround = (value * 3.28084) / 4294967296.0
+                    FSUIPC_Data.mStruct5.altitudeAboveGround = (value * 3.28084) / 65536.0
                 End If
             End If
         Catch ex As Exception
@@ -296,10 +296,10 @@ Public Class FSUIPC_Environment
         FSUIPC_Data.result = False
         FSUIPC_Data.dwFSReq = 0
         FSUIPC_Data.dwOffset = 1408
-        FSUIPC_Data.dwSize = 8
+        FSUIPC_Data.dwSize = 4
         FSUIPC_Data.token = 0
 
-        Dim value As Int64     ' declared here 20090927
+        Dim value As Int32     ' declared here 20090927
         Try
             If FSUIPC_Data.mFSUIPCFunctions IsNot Nothing Then
                 FSUIPC_Data.result = FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Read(FSUIPC_Data.dwOffset, FSUIPC_Data.dwSize, FSUIPC_Data.token, FSUIPC_Data.dwResult)
@@ -309,8 +309,8 @@ Public Class FSUIPC_Environment
                 If FSUIPC_Data.result Then
                     FSUIPC_Data.result = FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Get(FSUIPC_Data.token, value)
                 End If
-                ' 2^32 is a full turn; a raw value of 2^30 gives 90 degrees. The result stays in
-                ' mHeading until requestData applies magVar.
+                ' 2^32 is a full turn; a raw value of 2^30 gives 90 degrees. Read signed, a heading
+                ' past 180 comes out negative, and requestData wraps it when it applies magVar.
                 If FSUIPC_Data.result Then
                     ' Aircraft heading in True degrees
                     ' Authentic 65536*65536 = 360 degrees
@@ -423,10 +423,10 @@ Public Class FSUIPC_Environment
         FSUIPC_Data.result = False
         FSUIPC_Data.dwFSReq = 0
         FSUIPC_Data.dwOffset = 3730              ' Wind Direction offset 0E92
-        FSUIPC_Data.dwSize = 8
+        FSUIPC_Data.dwSize = 2
         FSUIPC_Data.token = 0
 
-        Dim value As Int64
+        Dim value As Short
 
         Try
             If FSUIPC_Data.mFSUIPCFunctions IsNot Nothing Then
@@ -437,8 +437,8 @@ Public Class FSUIPC_Environment
                 If FSUIPC_Data.result Then
                     FSUIPC_Data.result = FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Get(FSUIPC_Data.token, value)
                 End If
-                ' Example: 16384 gives 90 degrees. The result stays in mWindDir until requestData
-                ' decides whether magVar applies.
+                ' Example: 16384 gives 90 degrees. Read signed, a direction past 180 comes out
+                ' negative; requestData wraps it once it decides whether magVar applies.
                 If FSUIPC_Data.result Then
                     'Wind Direction is True degrees, not magnetic
                     ' Range: 0=Y, 16384=X, 32768=-Y, 49152=-X whilst 65536=360 degrees.

@@ -362,13 +362,13 @@ Public Class FSUIPC_Instruments
     End Sub
 
     Private Sub requestStallWarning()
-        Dim stallWarning As Short
+        Dim stallWarning As Byte
 
         'prepare for the Read
         FSUIPC_Data.result = False
         FSUIPC_Data.dwFSReq = 0
         FSUIPC_Data.dwOffset = &H36C
-        FSUIPC_Data.dwSize = 2
+        FSUIPC_Data.dwSize = 1
         FSUIPC_Data.token = 0
         stallWarning = 0
         Try
@@ -398,13 +398,13 @@ Public Class FSUIPC_Instruments
 
     Private Sub requestOverspeedWarning()
 
-        Dim overSpeedWarning As Short
+        Dim overSpeedWarning As Byte
 
         'prepare for the Read
         FSUIPC_Data.result = False
         FSUIPC_Data.dwFSReq = 0
         FSUIPC_Data.dwOffset = &H36D
-        FSUIPC_Data.dwSize = 2
+        FSUIPC_Data.dwSize = 1
         FSUIPC_Data.token = 0
         overSpeedWarning = 0
         Try

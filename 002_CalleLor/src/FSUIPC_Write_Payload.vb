@@ -27,7 +27,7 @@ Public Class FSUIPC_Write_Payload
 
     ''' <summary>
     ''' Sums the first numStations entries and queues three values from them: the total load, that
-    ''' load times 32.174, and a zero-fuel figure built on emptyWeight. With numStations of zero or
+    ''' load in slugs (divided by 32.174), and a zero-fuel figure built on emptyWeight. With numStations of zero or
     ''' less the loop does not run, the load is 0, and all three values are still written.
     ''' </summary>
     Public Sub RefreshPayloadData(stationArray() As Double, numStations As Integer, emptyWeight As Double)
@@ -49,8 +49,8 @@ Public Class FSUIPC_Write_Payload
         ' Push total loaded weight
         PopCurrLoadedWeight(totalLoad)
 
-        ' Example: a total load of 1000 gives 1000 × 32.174 = 32174.
-        totalMoment += totalLoad * 32.174
+        ' Example: a total load of 1000 lb gives 1000 / 32.174 = 31.08 slugs.
+        totalMoment += totalLoad / 32.174
 
         ' Push total mass (slugs)
         PopCurrMass(totalMoment)
