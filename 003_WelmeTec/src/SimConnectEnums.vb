@@ -59,12 +59,12 @@ Public Class SimConnectEnums
         Beacon = 2
         Landing = 4
         Taxi = 8
-        Strobe = 10
-        Panel = 20
-        Recognition = 40
-        Wing = 80
-        Logo = 100
-        Cabin = 200
+        Strobe = &H10
+        Panel = &H20
+        Recognition = &H40
+        Wing = &H80
+        Logo = &H100
+        Cabin = &H200
     End Enum
 
     ''' <summary>

@@ -21,16 +21,16 @@ Public Class SimConnect_ActivationContextHelper
         Public lpApplicationName As String
     End Structure
 
-    <DllImport("KERNEL32.dll", EntryPoint:="CreateActCtx")> _
+    <DllImport("KERNEL32.dll", EntryPoint:="CreateActCtx", SetLastError:=True)> _
     Private Shared Function CreateActCtx(ByRef actctx As ACTCTX) As IntPtr
     End Function
 
-    <DllImport("KERNEL32.dll", EntryPoint:="ActivateActCtx")> _
-    Private Shared Function ActivateActCtx(hActCtx As IntPtr, ByRef lpCookie As UInteger) As <MarshalAs(UnmanagedType.Bool)> Boolean
+    <DllImport("KERNEL32.dll", EntryPoint:="ActivateActCtx", SetLastError:=True)> _
+    Private Shared Function ActivateActCtx(hActCtx As IntPtr, ByRef lpCookie As IntPtr) As <MarshalAs(UnmanagedType.Bool)> Boolean
     End Function
 
     <DllImport("KERNEL32.dll", EntryPoint:="DeactivateActCtx")> _
-    Private Shared Function DeactivateActCtx(dwFlags As UInteger, lpCookie As UInteger) As <MarshalAs(UnmanagedType.Bool)> Boolean
+    Private Shared Function DeactivateActCtx(dwFlags As UInteger, lpCookie As IntPtr) As <MarshalAs(UnmanagedType.Bool)> Boolean
     End Function
 
     <DllImport("KERNEL32.dll", EntryPoint:="ReleaseActCtx")> _
@@ -65,7 +65,7 @@ Public Class SimConnect_ActivationContextHelper
 
     Public Sub Clear()
         ' A zero handle means nothing is held, so repeated calls do nothing.
-        If 0 <> m_hActCtx.ToInt32 Then
+        If IntPtr.Zero <> m_hActCtx Then
             ReleaseActCtx(m_hActCtx)
             m_hActCtx = IntPtr.Zero
         End If
@@ -86,9 +86,15 @@ Public Class SimConnect_ActivationContextHelper
         actCtx.dwFlags = ACTCTX_FLAG_ASSEMBLY_DIRECTORY_VALID
 
         Try
-            ' CreateActCtx reports failure through the handle it returns rather than by throwing.
-            ' The catch only covers errors raised on the managed side.
+            ' CreateActCtx reports failure through the handle it returns rather than by throwing:
+            ' an invalid handle (-1) is not kept, and the Win32 error goes to dwError. The catch
+            ' only covers errors raised on the managed side.
             m_hActCtx = CreateActCtx(actCtx)
+            If m_hActCtx = New IntPtr(-1) Then
+                dwError = CUInt(Marshal.GetLastWin32Error())
+                m_hActCtx = IntPtr.Zero
+                Return False
+            End If
             Return True
         Catch ex As Exception
             Return False
@@ -101,12 +107,16 @@ Public Class SimConnect_ActivationContextHelper
 
         Try
 
-            Dim nActCtxCookie As UInteger = CUInt(cookie)
+            Dim nActCtxCookie As IntPtr = cookie
 
             ' Activation is per thread. The returned cookie must go to DeactivateContext on the
-            ' same thread, before the handle is released.
-            ActivateActCtx(m_hActCtx, nActCtxCookie)
-            cookie = New IntPtr(nActCtxCookie)
+            ' same thread, before the handle is released. A failed activation gives a zero cookie
+            ' and its Win32 error in dwError.
+            If ActivateActCtx(m_hActCtx, nActCtxCookie) Then
+                cookie = nActCtxCookie
+            Else
+                dwError = CUInt(Marshal.GetLastWin32Error())
+            End If
         Catch ex As Exception
         End Try
         Return cookie
@@ -114,7 +124,7 @@ Public Class SimConnect_ActivationContextHelper
 
     Public Function DeactivateContext(cookie As IntPtr, ByRef dwError As UInteger) As Boolean
         Try
-            DeactivateActCtx(0, CUInt(cookie))
+            DeactivateActCtx(0, cookie)
             Return True
         Catch ex As Exception
             Return False
