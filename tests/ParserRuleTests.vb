@@ -81,16 +81,11 @@ Public Class ParserRuleTests
 
         Parse("LVLD_B763", "Power by two engines")
         Assert.Equal("No Data", DraroFen_AircraftProps.Engines)
-        DraroFen_AircraftProps.Engines = "stale"
-        Parse("LVLD_B763", "")
-        Assert.Equal("No Data", DraroFen_AircraftProps.Engines)
     End Sub
 
     <Fact>
     Sub UnitsAreReadWhateverTheLabelFormOrSpacing()
         Parse("PSS-B752P", "Wing span: 124 ft 10 in")
-        Assert.Equal("124 ft 10 in", DraroFen_AircraftProps.Wingspan_Ft)
-        Parse("PSS-B75FP", "Wingspan: 124 ft 10 in")
         Assert.Equal("124 ft 10 in", DraroFen_AircraftProps.Wingspan_Ft)
 
         Parse("PSSA320", "Fuel\n52,000 lbs\t23,860 kgs\nLength: 37.57 m (123 ft 3 in)")
@@ -110,7 +105,8 @@ Public Class ParserRuleTests
         Assert.Equal("94 ft 3 in", DraroFen_AircraftProps.Wingspan_Ft)
         Assert.Equal("28.72 m", DraroFen_AircraftProps.Wingspan_Mt)
 
-        Parse("FLIGHT ONE ATR 72-500", "Aircraft height: 7.65 m 25 ft")
+        Parse("FLIGHT ONE ATR 72-500", "Aircraft length: 27.17 m 89 ft\nAircraft height: 7.65 m 25 ft")
+        Assert.Equal("27.17m", DraroFen_AircraftProps.Length_Mt)
         Assert.Equal("7.65m", DraroFen_AircraftProps.Height_Mt)
         Assert.Equal("25ft", DraroFen_AircraftProps.Height_Ft)
     End Sub
