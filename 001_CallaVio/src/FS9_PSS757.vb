@@ -199,14 +199,14 @@ Public Class FS9_PSS757
                                         DraroFen_AircraftProps.Fuel_Capacity_Gal = perfdataB(x)
                                     End If
                                     tmpGalFound = True
-                                Case "lb"
+                                Case "lb", "bs"
                                     If Not IsNumeric(Left(perfdataB(x), 1)) Then
                                         DraroFen_AircraftProps.Fuel_Capacity_Lbs = perfdataB(x).Remove(0, 1).Trim
                                     Else
                                         DraroFen_AircraftProps.Fuel_Capacity_Lbs = perfdataB(x)
                                     End If
                                     tmpLbFound = True
-                                Case "kg"
+                                Case "kg", "gs"
                                     If Not IsNumeric(Left(perfdataB(x), 1)) Then
                                         DraroFen_AircraftProps.Fuel_Capacity_Kgs = perfdataB(x).Remove(0, 1).Trim
                                     Else
@@ -467,18 +467,18 @@ Public Class FS9_PSS757
                         Exit For
                     Else
                         For x As Integer = 0 To perfdataB.Length - 1
-                            ' The last two characters pick the unit, "lb" for pounds and "kg"
-                            ' for kilograms; tokens with any other ending are ignored.
+                            ' The last two characters pick the unit, "lb" or "bs" for pounds and
+                            ' "kg" or "gs" for kilograms; tokens with any other ending are ignored.
                             Dim tempStr As String = Right(perfdataB(x), 2).ToLower
                             Select Case tempStr
-                                Case "lb"
+                                Case "lb", "bs"
                                     If Not IsNumeric(Left(perfdataB(x), 1)) Then
                                         DraroFen_AircraftProps.Usefull_Load_Lbs = perfdataB(x).Remove(0, 1).Trim
                                     Else
                                         DraroFen_AircraftProps.Usefull_Load_Lbs = perfdataB(x)
                                     End If
                                     tmpLBLoadFound = True
-                                Case "kg"
+                                Case "kg", "gs"
                                     If Not IsNumeric(Left(perfdataB(x), 1)) Then
                                         DraroFen_AircraftProps.Usefull_Load_Kgs = perfdataB(x).Remove(0, 1).Trim
                                     Else

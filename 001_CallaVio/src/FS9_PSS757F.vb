@@ -226,8 +226,8 @@ Public Class FS9_PSS757F
                     For x As Integer = 0 To temp.Length - 1
 
                         ' "al" is tested before the one-letter "l" case below, so a "gal" field is
-                        ' filed as gallons and never as liters. Only fields ending exactly in
-                        ' "al", "lb" or "kg" match, so a field ending in "lbs" is not taken here.
+                        ' filed as gallons and never as liters. Fields ending in "al", "lb" or "kg",
+                        ' or in the "bs" and "gs" of "lbs" and "kgs", match here.
                         Select Case Right(temp(x), 2).ToLower
                             Case "al"
                                 If IsNumeric(Left(temp(x), 1)) = False Then
@@ -238,7 +238,7 @@ Public Class FS9_PSS757F
                                     runOnceAl = True
                                 End If
 
-                            Case "lb"
+                            Case "lb", "bs"
                                 If IsNumeric(Left(temp(x), 1)) = False Then
                                     DraroFen_AircraftProps.Fuel_Capacity_Lbs = temp(x).Remove(0, 1).Trim
                                     runOncefLb = True
@@ -246,7 +246,7 @@ Public Class FS9_PSS757F
                                     DraroFen_AircraftProps.Fuel_Capacity_Lbs = temp(x)
                                     runOncefLb = True
                                 End If
-                            Case "kg"
+                            Case "kg", "gs"
                                 If IsNumeric(Left(temp(x), 1)) = False Then
                                     DraroFen_AircraftProps.Fuel_Capacity_Kgs = temp(x).Remove(0, 1).Trim
                                     runOncefKg = True
@@ -509,13 +509,13 @@ Public Class FS9_PSS757F
                         line = DraroFen_String_Methods.removeQuotes(perfData(cnt + 1))
                     End If
 
-                    ' Only fields ending exactly in "lb" or "kg" are taken; a field ending in
-                    ' "lbs" is not matched.
+                    ' Only fields ending in "lb" or "kg", or in the "bs" and "gs" of "lbs" and
+                    ' "kgs", are taken.
                     Dim temp() As String = line.Split(ControlChars.Tab)
                     If temp Is Nothing Then Exit For
                     For x As Integer = 0 To temp.Length - 1
                         Select Case Right(temp(x), 2).ToLower
-                            Case "lb"
+                            Case "lb", "bs"
                                 If IsNumeric(Left(temp(x), 1)) = False Then
                                     DraroFen_AircraftProps.Usefull_Load_Lbs = temp(x).Remove(0, 1).Trim
                                     runOncelbs = True
@@ -524,7 +524,7 @@ Public Class FS9_PSS757F
                                     runOncelbs = True
                                 End If
 
-                            Case "kg"
+                            Case "kg", "gs"
                                 If IsNumeric(Left(temp(x), 1)) = False Then
                                     DraroFen_AircraftProps.Usefull_Load_Kgs = temp(x).Remove(0, 1).Trim
                                     runOnceKgs = True

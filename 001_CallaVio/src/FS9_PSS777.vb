@@ -235,7 +235,7 @@ Public Class FS9_PSS777
                                         success = True
                                     End If
 
-                                Case "lb" ' lbs
+                                Case "lb", "bs" ' lbs
                                     If Not IsNumeric(Left(stringParse(j), 1)) Then
                                         DraroFen_AircraftProps.Fuel_Capacity_Lbs = stringParse(j).Remove(0, 1).Trim
                                         success2 = True
@@ -244,7 +244,7 @@ Public Class FS9_PSS777
                                         success2 = True
                                     End If
 
-                                Case "kg" ' kgs
+                                Case "kg", "gs" ' kgs
                                     If Not IsNumeric(Left(stringParse(j), 1)) Then
                                         DraroFen_AircraftProps.Fuel_Capacity_Kgs = stringParse(j).Remove(0, 1).Trim
                                         success3 = True
@@ -599,7 +599,7 @@ Public Class FS9_PSS777
                             ' Suffixes are compared without trimming, so the unit must be the last
                             ' character of the token.
                             Select Case Right(stringParse(j), 2).ToLower
-                                Case "lb"
+                                Case "lb", "bs"
                                     If Not IsNumeric(Left(stringParse(j), 1)) Then
                                         DraroFen_AircraftProps.Usefull_Load_Lbs = stringParse(j).Remove(0, 1).Trim
                                         success1 = True
@@ -608,7 +608,7 @@ Public Class FS9_PSS777
                                         success1 = True
                                     End If
 
-                                Case "kg"
+                                Case "kg", "gs"
                                     If Not IsNumeric(Left(stringParse(j), 1)) Then
                                         DraroFen_AircraftProps.Usefull_Load_Kgs = stringParse(j).Remove(0, 1).Trim
                                         success2 = True

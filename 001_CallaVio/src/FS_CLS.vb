@@ -229,8 +229,8 @@ Public Class FS_CLS
                         For cl = 0 To tmpData.Length - 1 Step 1
                             ' The two-letter checks must come before the single "l" test, because
                             ' "gal" also ends in "l" and would otherwise be stored as litres. Only
-                            ' a piece whose ending matches none of "al", "lb" or "kg" falls
-                            ' through to the litres branch.
+                            ' a piece whose ending matches none of "al", "lb", "bs", "kg" or "gs"
+                            ' falls through to the litres branch.
                             unit = Strings.Right(tmpData(cl).Trim, 2).ToLower
                             If unit = "al" Then
                                 If Not IsNumeric((Strings.Left(tmpData(cl), 1))) Then
@@ -240,7 +240,7 @@ Public Class FS_CLS
                                     DraroFen_AircraftProps.Fuel_Capacity_Gal = tmpData(cl)
                                     gallonFound = True
                                 End If
-                            ElseIf unit = "lb" Then
+                            ElseIf unit = "lb" Or unit = "bs" Then
                                 If Not IsNumeric((Strings.Left(tmpData(cl), 1))) Then
                                     DraroFen_AircraftProps.Fuel_Capacity_Lbs = tmpData(cl).Remove(0, 1).Trim
                                     lbFound = True
@@ -248,7 +248,7 @@ Public Class FS_CLS
                                     DraroFen_AircraftProps.Fuel_Capacity_Lbs = tmpData(cl)
                                     lbFound = True
                                 End If
-                            ElseIf unit = "kg" Then
+                            ElseIf unit = "kg" Or unit = "gs" Then
                                 If Not IsNumeric((Strings.Left(tmpData(cl), 1))) Then
                                     DraroFen_AircraftProps.Fuel_Capacity_Kgs = tmpData(cl).Remove(0, 1).Trim
                                     kgFound = True

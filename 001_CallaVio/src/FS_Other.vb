@@ -302,7 +302,7 @@ Public Class FS_Other
                                         DraroFen_AircraftProps.Fuel_Capacity_Gal = tmpArray(intCounter2)
                                         valueFound1 = True
                                     End If
-                                Case "lb"
+                                Case "lb", "bs"
                                     If Not IsNumeric(Microsoft.VisualBasic.Left(tmpArray(intCounter2), 1)) Then
                                         DraroFen_AircraftProps.Fuel_Capacity_Lbs = tmpArray(intCounter2).Remove(0, 1).Trim
                                         valueFound3 = True
@@ -310,7 +310,7 @@ Public Class FS_Other
                                         DraroFen_AircraftProps.Fuel_Capacity_Lbs = tmpArray(intCounter2)
                                         valueFound3 = True
                                     End If
-                                Case "kg"
+                                Case "kg", "gs"
                                     If Not IsNumeric(Microsoft.VisualBasic.Left(tmpArray(intCounter2), 1)) Then
                                         DraroFen_AircraftProps.Fuel_Capacity_Kgs = tmpArray(intCounter2).Remove(0, 1).Trim
                                         valueFound4 = True
@@ -728,10 +728,10 @@ Public Class FS_Other
                         If tmpArray Is Nothing Then Exit For
                         Dim intCounter2 As Integer
                         For intCounter2 = 0 To tmpArray.Length - 1
-                            ' The same suffix rule as fuel applies: "lb" and "kg" must be the last
-                            ' two characters of the token.
+                            ' The same suffix rule as fuel applies: "lb" ("bs") and "kg" ("gs") must
+                            ' be the last two characters of the token.
                             Select Case Microsoft.VisualBasic.Right(tmpArray(intCounter2), 2).ToLower
-                                Case "lb"
+                                Case "lb", "bs"
                                     If Not IsNumeric(Microsoft.VisualBasic.Left(tmpArray(intCounter2), 1)) Then
                                         DraroFen_AircraftProps.Usefull_Load_Lbs = tmpArray(intCounter2).Remove(0, 1).Trim
                                         valueFound1 = True
@@ -739,7 +739,7 @@ Public Class FS_Other
                                         DraroFen_AircraftProps.Usefull_Load_Lbs = tmpArray(intCounter2)
                                         valueFound1 = True
                                     End If
-                                Case "kg"
+                                Case "kg", "gs"
                                     If Not IsNumeric(Microsoft.VisualBasic.Left(tmpArray(intCounter2), 1)) Then
                                         DraroFen_AircraftProps.Usefull_Load_Kgs = tmpArray(intCounter2).Remove(0, 1).Trim
                                         valueFound2 = True
