@@ -21,7 +21,6 @@ Public Class DraroFen_Import_Aircraft
         Dim tmpDir As DirectoryInfo
         Dim NewAircraftList() As String = Nothing
         Dim configName As String = "aircraft.cfg"
-        Dim callaVioConfigExists As Boolean = False
         Dim drarofenConfigExists, goodAircraft As Boolean
         Dim c As Integer
         goodAircraft = False
@@ -91,8 +90,8 @@ Public Class DraroFen_Import_Aircraft
         Dim tmpDir As DirectoryInfo = Nothing
         Dim DraroFenDirInfo As DirectoryInfo = Nothing
         Dim NewImportArray() As String = Nothing
-        Dim i, importCtr, c As Integer
-        Dim FsStampDate, DraroFenStampDate As Date
+        Dim i, importCtr As Integer
+        Dim FsStampDate As Date
         Dim foundIt, isCurrent, isNotSleeping As Boolean
         Dim configName As String
         Dim tempSleeping As Boolean
@@ -111,7 +110,7 @@ Public Class DraroFen_Import_Aircraft
                         For Each DraroFenDirInfo In tmpDir.GetDirectories
                             ' This is an exact, case-sensitive match against the database folder
                             ' names.
-                            foundIt = IIf(DraroFenDirInfo.Name = importArray(i), True, False)
+                            foundIt = (DraroFenDirInfo.Name = importArray(i))
                             If foundIt Then Exit For
                         Next
 
@@ -144,7 +143,7 @@ Public Class DraroFen_Import_Aircraft
                                     ' listed again only when its FS config was written at least
                                     ' one whole second after the stamp. An equal or older write
                                     ' time leaves it out.
-                                    isCurrent = IIf(DateDiff(DateInterval.Second, tempStampDate, FsStampDate) > 0, True, False)
+                                    isCurrent = (DateDiff(DateInterval.Second, tempStampDate, FsStampDate) > 0)
                                     'check if sleeping is still consistent
                                     If configName.EndsWith(".sleep") Then
                                         tempSleeping = True
@@ -405,7 +404,7 @@ Public Class DraroFen_Import_Aircraft
         ' This stamp is written with the local culture's date format.
         ' CheckAgainstExistingAircraft parses it back, falling back to swapping day and month.
         DraroFen_AircraftProps.Config_Date_Stamp = File.GetLastWriteTime(FSAircraftPath & "\" & configName).ToString
-        DraroFen_AircraftProps.Sleeping = IIf(configName.EndsWith(".sleep"), True, False)
+        DraroFen_AircraftProps.Sleeping = configName.EndsWith(".sleep")
         Try
             DraroFen_AircraftProps.Flaps_Up_Stall_Speed = CSng(FixRegionalDecimal(ReadIni(FSAircraftPath & "\" & configName, "Reference Speeds",
                                 "flaps_up_stall_speed")))
@@ -799,8 +798,8 @@ Public Class DraroFen_Import_Aircraft
                      "Config_Date_Stamp")
         ' Only the exact text "True" means sleeping. WriteAircraftCfg writes the Boolean as "True"
         ' or "False".
-        DraroFen_AircraftProps.Sleeping = IIf(ReadIni(currAircraftPath & "\aircraft.cfg", "Aircraft Details",
-                        "Sleeping") = "True", True, False)
+        DraroFen_AircraftProps.Sleeping = (ReadIni(currAircraftPath & "\aircraft.cfg", "Aircraft Details",
+                        "Sleeping") = "True")
         DraroFen_AircraftProps.Num_Stations = PopNumStations(DraroFen_AircraftProps.FS_Aircraft_Path)
     End Sub
     ''' <summary>

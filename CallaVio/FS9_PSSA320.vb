@@ -1,5 +1,3 @@
-Imports DraroFenUtil.DraroFen_Console_Methods
-
 ''' <summary>
 ''' Fills the shared aircraft record by scanning the specification text line by line. Each property
 ''' reads only the first line whose lowercased text contains its keyword. Any unit not found there

@@ -1,5 +1,3 @@
-Imports DraroFenUtil.DraroFen_Console_Methods
-
 ''' <summary>
 ''' Fills the shared record from fixed figures chosen by variant number, 200 or 300. Engines,
 ''' service ceiling and wingspan are the same for both variants.

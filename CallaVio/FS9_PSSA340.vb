@@ -1,5 +1,3 @@
-Imports DraroFenUtil.DraroFen_Console_Methods
-
 ''' <summary>
 ''' Fixed figures per variant, 200 or 300. Engines, ceiling and wingspan are shared by both, and
 ''' length and height are identical for the two.
