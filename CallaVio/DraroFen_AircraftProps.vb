@@ -38,13 +38,13 @@ Public Class DraroFen_AircraftProps
         End Set
     End Property
 
-    Private Shared mAircraftAircraftTypeRole As String
+    Private Shared mAircraftTypeRole As String
     Public Shared Property AircraftTypeRole() As String
         Get
-            Return mAircraftAircraftTypeRole
+            Return mAircraftTypeRole
         End Get
         Set(ByVal Value As String)
-            mAircraftAircraftTypeRole = Value
+            mAircraftTypeRole = Value
         End Set
     End Property
 

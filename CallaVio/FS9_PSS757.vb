@@ -79,8 +79,8 @@ Public Class FS9_PSS757
                         Exit For
                     Else
                         For x As Integer = 0 To perfdataB.Length - 1
-                            Dim saux As String = Right(perfdataB(x), 1).ToLower
-                            Select Case saux
+                            Dim suffix As String = Right(perfdataB(x), 1).ToLower
+                            Select Case suffix
                                 Case "t"
                                     DraroFen_AircraftProps.Service_Ceiling_Ft = perfdataB(x)
                                     tmpftCeiling = True
@@ -122,8 +122,8 @@ Public Class FS9_PSS757
                         For x As Integer = 0 To perfDataB.Length - 1
                             ' The unit is the last two characters of the trimmed piece. For ":
                             ' 6,400 nm" the piece " 6,400 nm" ends in "nm".
-                            Dim saux As String = Right(perfDataB(x).Trim, 2).ToLower
-                            Select Case saux
+                            Dim suffix As String = Right(perfDataB(x).Trim, 2).ToLower
+                            Select Case suffix
                                 Case "nm"
                                     ' A piece that starts with a non-digit, such as the space
                                     ' left after the colon, loses that first character and is
@@ -187,8 +187,8 @@ Public Class FS9_PSS757
                         Exit For
                     Else
                         For x As Integer = 0 To perfdataB.Length - 1
-                            Dim saux As String = Right(perfdataB(x), 2).ToLower
-                            Select Case saux
+                            Dim suffix As String = Right(perfdataB(x), 2).ToLower
+                            Select Case suffix
                                 ' "gal" also ends in "l", so this case has to stay ahead of
                                 ' the Case Else liters test or gallon values would be stored
                                 ' as liters.

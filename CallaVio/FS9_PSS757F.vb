@@ -62,14 +62,10 @@ Public Class FS9_PSS757F
                 ' The first line containing "engines" and a colon wins. The text comparison ignores
                 ' case.
                 If InStr(perfData(cnt).Trim.ToLower, "engines", CompareMethod.Text) > 0 And InStr(perfData(cnt), ":") > 0 Then
-                    Dim descit As String
-
                     Dim temp() As String = perfData(cnt).Split(":"c)
                     ' Only the text between the first and second colon is kept; anything after a
                     ' second colon is dropped.
-                    descit = temp(1)
-
-                    DraroFen_AircraftProps.Engines = descit
+                    DraroFen_AircraftProps.Engines = temp(1)
                     runOnce = True
                     Exit For
                 End If

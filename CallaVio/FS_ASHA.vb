@@ -41,9 +41,8 @@ Public Class FS_ASHA
             value = DraroFen_String_Methods.insertLineFeedChar(value)
             value = DraroFen_String_Methods.insertTabChar(value)
             ' Splits only on line feed, so the calls above must run first; text with no line feed
-            ' comes back as a single line. CType is needed because Option Strict On forbids an
-            ' implicit String to Char conversion.
-            Return value.Split(CType(vbLf, Char))
+            ' comes back as a single line.
+            Return value.Split(ControlChars.Lf)
         Catch ex As Exception
             Return Nothing
         End Try
@@ -56,14 +55,14 @@ Public Class FS_ASHA
     ''' </summary>
     Private Shared Sub GetEngines(ByVal perfData() As String)
         Dim fndEngines As Boolean = False
-        Dim arrPrpPrt() As String
+        Dim arrEngines() As String
         Dim i As Integer
         Try
             If Not perfData Is Nothing Then
                 For i = 0 To perfData.Length - 1
                     If InStr(perfData(i).Trim.ToLower, "engine", CompareMethod.Text) > 0 Then
-                        arrPrpPrt = perfData(i).Split(CType(":", Char))
-                        DraroFen_AircraftProps.Engines = arrPrpPrt(1).Trim
+                        arrEngines = perfData(i).Split(":"c)
+                        DraroFen_AircraftProps.Engines = arrEngines(1).Trim
                         fndEngines = True
                         Exit For
                     End If
@@ -89,7 +88,7 @@ Public Class FS_ASHA
             If Not perfData Is Nothing Then
                 For i = 0 To perfData.Length - 1
                     If InStr(perfData(i).Trim.ToLower, "service ceiling", CompareMethod.Text) > 0 Then
-                        arrSvcCeiling = perfData(i).Trim.Split(CType(":", Char))
+                        arrSvcCeiling = perfData(i).Trim.Split(":"c)
 
                         If arrSvcCeiling Is Nothing Then Exit For
 
@@ -133,7 +132,7 @@ Public Class FS_ASHA
             If Not perfData Is Nothing Then
                 For i = 0 To perfData.Length - 1
                     If InStr(perfData(i).Trim.ToLower, "range with external fuel", CompareMethod.Text) > 0 Then
-                        arrRange = perfData(i).Split(CType(":", Char))
+                        arrRange = perfData(i).Split(":"c)
 
                         If arrRange Is Nothing Then Exit For
 
@@ -206,40 +205,40 @@ Public Class FS_ASHA
         Dim fndFT As Boolean = False
         Dim fndMT As Boolean = False
         Dim i, t As Integer
-        Dim arrLenght() As String
+        Dim arrLength() As String
         Try
             If Not perfData Is Nothing Then
                 For i = 0 To perfData.Length - 1
                     If InStr(perfData(i).Trim.ToLower, "length", CompareMethod.Text) > 0 Or InStr(perfData(i).Trim.ToLower, "lenght", CompareMethod.Text) > 0 Then
-                        arrLenght = perfData(i).Split(CType(":", Char))
+                        arrLength = perfData(i).Split(":"c)
 
-                        If arrLenght Is Nothing Then Exit For
+                        If arrLength Is Nothing Then Exit For
 
-                        For t = 0 To arrLenght.Length - 1
-                            Select Case Right(arrLenght(t), 1).ToLower
+                        For t = 0 To arrLength.Length - 1
+                            Select Case Right(arrLength(t), 1).ToLower
                                 Case "m"
-                                    If Not IsNumeric(Left(arrLenght(t), 1)) Then
-                                        DraroFen_AircraftProps.Length_Mt = arrLenght(t).Remove(0, 1).Trim
+                                    If Not IsNumeric(Left(arrLength(t), 1)) Then
+                                        DraroFen_AircraftProps.Length_Mt = arrLength(t).Remove(0, 1).Trim
                                         fndMT = True
                                     Else
-                                        DraroFen_AircraftProps.Length_Mt = arrLenght(t)
+                                        DraroFen_AircraftProps.Length_Mt = arrLength(t)
                                         fndMT = True
                                     End If
                                 Case Else
-                                    If InStr(arrLenght(t), "ft", CompareMethod.Text) > 0 Then
-                                        If Not IsNumeric(Left(arrLenght(t), 1)) Then
-                                            DraroFen_AircraftProps.Length_Ft = arrLenght(t).Remove(0, 1).Trim
+                                    If InStr(arrLength(t), "ft", CompareMethod.Text) > 0 Then
+                                        If Not IsNumeric(Left(arrLength(t), 1)) Then
+                                            DraroFen_AircraftProps.Length_Ft = arrLength(t).Remove(0, 1).Trim
                                             fndFT = True
                                         Else
-                                            DraroFen_AircraftProps.Length_Ft = arrLenght(t)
+                                            DraroFen_AircraftProps.Length_Ft = arrLength(t)
                                             fndFT = True
                                         End If
-                                    ElseIf InStr(arrLenght(t), "'", CompareMethod.Text) > 0 Then
-                                        If Not IsNumeric(Left(arrLenght(t), 1)) Then
-                                            DraroFen_AircraftProps.Length_Ft = arrLenght(t).Remove(0, 1).Trim
+                                    ElseIf InStr(arrLength(t), "'", CompareMethod.Text) > 0 Then
+                                        If Not IsNumeric(Left(arrLength(t), 1)) Then
+                                            DraroFen_AircraftProps.Length_Ft = arrLength(t).Remove(0, 1).Trim
                                             fndFT = True
                                         Else
-                                            DraroFen_AircraftProps.Length_Ft = arrLenght(t)
+                                            DraroFen_AircraftProps.Length_Ft = arrLength(t)
                                             fndFT = True
                                         End If
                                     End If
@@ -269,7 +268,7 @@ Public Class FS_ASHA
             If Not perfData Is Nothing Then
                 For i = 0 To perfData.Length - 1
                     If InStr(perfData(i).Trim.ToLower, "height", CompareMethod.Text) > 0 Then
-                        arrHeight = perfData(i).Split(CType(":", Char))
+                        arrHeight = perfData(i).Split(":"c)
 
                         If arrHeight Is Nothing Then Exit For
 
@@ -327,7 +326,7 @@ Public Class FS_ASHA
             If Not perfData Is Nothing Then
                 For i = 0 To perfData.Length - 1
                     If InStr(perfData(i).Trim.ToLower, "span", CompareMethod.Text) > 0 Or InStr(perfData(i).Trim.ToLower, "wing span", CompareMethod.Text) > 0 Then
-                        arrWingSpan = perfData(i).Split(CType(":", Char))
+                        arrWingSpan = perfData(i).Split(":"c)
 
                         If arrWingSpan Is Nothing Then Exit For
 
