@@ -28,7 +28,7 @@ Public Class FSUIPC_Instruments
 
         ' Each check tests the dwResult left by the read just before it. The first non-OK result
         ' stops the poll before any later read and before sendData.
-        If (FSUIPC_Data.dwResult = CInt(FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK)) Then
+        If (FSUIPC_Data.dwResult = FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK) Then
 
             ' True Airspeed
             requestAirspeedTrue()
@@ -43,7 +43,7 @@ Public Class FSUIPC_Instruments
 
         ' This check covers the true airspeed read, the next one the indicated airspeed read, and
         ' so on down the list.
-        If (FSUIPC_Data.dwResult = CInt(FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK)) Then
+        If (FSUIPC_Data.dwResult = FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK) Then
 
             ' Indicated Airspeed (Indicated Airspeed is never negative)
             requestAirspeedIndicated()
@@ -58,7 +58,7 @@ Public Class FSUIPC_Instruments
 
         '+++++	Request and read Gears ++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
 
-        If (FSUIPC_Data.dwResult = CInt(FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK)) Then
+        If (FSUIPC_Data.dwResult = FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK) Then
 
             'Brakes
             requestBrakes()
@@ -73,7 +73,7 @@ Public Class FSUIPC_Instruments
 
         '+++++	Request and read Warning lights ++++++++++++++++++++++++++++++++++++++++++++++++++++++
 
-        If (FSUIPC_Data.dwResult = CInt(FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK)) Then
+        If (FSUIPC_Data.dwResult = FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK) Then
 
             'Stall warning 
             requestStallWarning()
@@ -86,7 +86,7 @@ Public Class FSUIPC_Instruments
 
         End If
 
-        If (FSUIPC_Data.dwResult = CInt(FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK)) Then
+        If (FSUIPC_Data.dwResult = FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK) Then
 
             'Overspeed warning
             requestOverspeedWarning()
@@ -100,7 +100,7 @@ Public Class FSUIPC_Instruments
         End If
 
         ' +++++ Sim is on ground ++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-        If (FSUIPC_Data.dwResult = CInt(FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK)) Then
+        If (FSUIPC_Data.dwResult = FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK) Then
 
             'Sim on ground
             requestSimOnGround()
@@ -114,7 +114,7 @@ Public Class FSUIPC_Instruments
         End If
 
         ' +++++ Vertical Speed ++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-        If (FSUIPC_Data.dwResult = CInt(FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK)) Then
+        If (FSUIPC_Data.dwResult = FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK) Then
 
             'Vertical speed
             requestVerticalSpeed()
@@ -128,7 +128,7 @@ Public Class FSUIPC_Instruments
         End If
 
         ' +++++ Indicated Altitude ++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-        If (FSUIPC_Data.dwResult = CInt(FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK)) Then
+        If (FSUIPC_Data.dwResult = FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK) Then
 
             'Indicated Altitude
             requestIndicatedAltitude()
@@ -142,7 +142,7 @@ Public Class FSUIPC_Instruments
         End If
 
         ' +++++ Everything looks OK, so send data to the instruments forms
-        If (FSUIPC_Data.dwResult = CInt(FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK)) Then
+        If (FSUIPC_Data.dwResult = FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK) Then
 
             'Send data
             RaiseEvent sendData(FSUIPC_Data.mStruct3)

@@ -22,7 +22,7 @@ Public Class FSUIPC_Lights
         RequestLights()
 
         ' Tests the dwResult left by the Read and Process calls in RequestLights.
-        If (FSUIPC_Data.dwResult = CInt(FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK)) Then
+        If (FSUIPC_Data.dwResult = FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK) Then
 
             ' Lights
             popLightValues()
@@ -36,7 +36,7 @@ Public Class FSUIPC_Lights
         End If
 
         ' +++++ Everything looks OK, so send data to the lights form
-        If (FSUIPC_Data.dwResult = CInt(FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK)) Then
+        If (FSUIPC_Data.dwResult = FSUIPC_Simconnect.FSUIPC_ERROR.FSUIPC_ERR_OK) Then
 
             'Send data
             RaiseEvent sendData(FSUIPC_Data.mStruct2)

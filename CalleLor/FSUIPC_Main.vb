@@ -62,8 +62,6 @@ Public Class FSUIPC_Main
                 ' Raised on every successful tick, not just once per connection.
                 If (FSUIPC_Data.dwResult = 0) Then RaiseEvent simConnected(True)
             Catch ex As Exception
-                Dim strEx As String
-                strEx = ex.Message
                 ' The exception is swallowed and the timer keeps running, so the next tick polls
                 ' again with the map still open.
                 RaiseEvent simConnected(False)
@@ -169,18 +167,18 @@ Public Class FSUIPC_Main
         ' Clears indices 0 through 65568 inclusive (65569 entries), so IPC and IPCdr must each
         ' hold at least that many elements.
         For i = 0 To 65568
-            FSUIPC_Data.IPC(i) = CByte(0)
+            FSUIPC_Data.IPC(i) = 0
             FSUIPC_Data.IPCdr(i) = False
         Next
 
-        FSUIPC_Data.IPCAlloc = CShort(0)
+        FSUIPC_Data.IPCAlloc = 0
 
-        FSUIPC_Data.m_hWnd = CInt(0)
-        FSUIPC_Data.m_msg = CInt(0)
-        FSUIPC_Data.m_atom = CInt(0)
-        FSUIPC_Data.m_hMap = CInt(0)
-        FSUIPC_Data.m_pView = CInt(0)
-        FSUIPC_Data.m_pNext = CInt(0)
+        FSUIPC_Data.m_hWnd = 0
+        FSUIPC_Data.m_msg = 0
+        FSUIPC_Data.m_atom = 0
+        FSUIPC_Data.m_hMap = 0
+        FSUIPC_Data.m_pView = 0
+        FSUIPC_Data.m_pNext = 0
     End Sub
 
     ''' <summary>
@@ -216,13 +214,13 @@ Public Class FSUIPC_Main
         ' Firstly find the window (we do this fresh each time in case FS is
         ' re-loaded).
 
-        FSUIPC_Data.m_hWnd = FSUIPC_Declares.FindWindowEx(CInt(0), CInt(0), CStr("UIPCMAIN"), VbNullString)
+        FSUIPC_Data.m_hWnd = FSUIPC_Declares.FindWindowEx(0, 0, "UIPCMAIN", VbNullString)
 
         ' If that fails, maybe we're dealing with FS98...  try its classname
 
         If (FSUIPC_Data.m_hWnd = 0) Then
             ' The FS98 flag only selects error 14 instead of 7 later.
-            FSUIPC_Data.m_hWnd = FSUIPC_Declares.FindWindowEx(CInt(0), CInt(0), CStr("FS98MAIN"), VbNullString)
+            FSUIPC_Data.m_hWnd = FSUIPC_Declares.FindWindowEx(0, 0, "FS98MAIN", VbNullString)
             FS98 = True
 
             If (FSUIPC_Data.m_hWnd = 0) Then
@@ -235,7 +233,7 @@ Public Class FSUIPC_Main
         ' Now get the atom and the message for this
         ' and build an IPC atom name and message ID.
 
-        FSUIPC_Data.m_msg = FSUIPC_Declares.RegisterWindowMessage(CStr("FSASMLIB:IPC"))
+        FSUIPC_Data.m_msg = FSUIPC_Declares.RegisterWindowMessage("FSASMLIB:IPC")
         If (FSUIPC_Data.m_msg = 0) Then
             dwResult = 3
             FSUIPC_Open = False
@@ -244,7 +242,7 @@ Public Class FSUIPC_Main
 
         Atom_iter = 0
 
-        Atom_iter += CInt(1)
+        Atom_iter += 1
         ' For process id &H1A2C this gives "FSASMLIB:IPC:1A2C:1" plus a null. Atom_iter is always
         ' 1 here.
         atomName = "FSASMLIB:IPC:" + Hex(FSUIPC_Declares.GetCurrentProcessId) + ":" + Hex(Atom_iter) + ControlChars.NullChar
@@ -262,7 +260,7 @@ Public Class FSUIPC_Main
         End If
 
         'Use new data method :
-        FSUIPC_Data.m_hMap = FSUIPC_Declares.CreateFileMapping(CInt(-1), CInt(0), CInt(FSUIPC_Declares.PAGE_READWRITE), CInt(0), CInt(32768), atomName)
+        FSUIPC_Data.m_hMap = FSUIPC_Declares.CreateFileMapping(-1, 0, FSUIPC_Declares.PAGE_READWRITE, 0, 32768, atomName)
 
         ' Since re-using the same Atomname after a program or server restart means the
         ' memory-map already exists, we'll get an error of ALREADY_EXISTS in this case,
@@ -298,13 +296,13 @@ Public Class FSUIPC_Main
 
             ' Request server version and if FS is connected
 
-            If Not (FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Read(13060, CInt(4), itemp, dwResult)) Then
+            If Not (FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Read(13060, 4, itemp, dwResult)) Then
                 FSUIPC_Close()
                 FSUIPC_Open = False
                 Exit Function
             End If
 
-            If Not (FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Read(13064, CInt(4), FS_Version, dwResult)) Then
+            If Not (FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Read(13064, 4, FS_Version, dwResult)) Then
                 FSUIPC_Close()
                 FSUIPC_Open = False
                 Exit Function
@@ -312,7 +310,7 @@ Public Class FSUIPC_Main
 
             ' VB's And does not short-circuit, so FSUIPC_Write runs on every pass. Only a write
             ' failure on the first pass (Time = 1) aborts the open.
-            If (Time < 2 And Not (FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Write(13066, CInt(2), Lib_Version, dwResult))) Then
+            If (Time < 2 And Not (FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Write(13066, 2, Lib_Version, dwResult))) Then
                 FSUIPC_Close()
                 FSUIPC_Open = False
                 Exit Function
