@@ -34,7 +34,7 @@ Public Class FSUIPC_Write_Payload
 
 
         Dim totalLoad As Double = 0.0
-        Dim totalMoment As Double = 0.0
+        Dim totalMass As Double = 0.0
         ' The load is multiplied by 256 before it is added here. For example, a load of 150 adds
         ' 38400, so emptyWeight has to arrive on that same scale for the sum to be one quantity.
         Dim zfw As Double = emptyWeight
@@ -50,10 +50,10 @@ Public Class FSUIPC_Write_Payload
         PopCurrLoadedWeight(totalLoad)
 
         ' Example: a total load of 1000 lb gives 1000 / 32.174 = 31.08 slugs.
-        totalMoment += totalLoad / 32.174
+        totalMass += totalLoad / 32.174
 
         ' Push total mass (slugs)
-        PopCurrMass(totalMoment)
+        PopCurrMass(totalMass)
 
         ' Push zero-fuel weight
         zfw += totalLoad * 256
