@@ -28,7 +28,7 @@ Public Class SimConnect_Main
     Private WithEvents mSimconnectWx As New SimConnect_Wx_Main
     Private WithEvents mSimconnectPayload As New SimConnect_Payload
     Private WithEvents mSimconnectCofG As New SimConnect_CofG
-    Private stationsRegsitered As Boolean
+    Private stationsRegistered As Boolean
 
     Private mLat As Single = 0
     Private mLong As Single = 0
@@ -160,7 +160,7 @@ Public Class SimConnect_Main
             ' Dispose serves the same purpose as SimConnect_Close()
             fsx_simconnect.Dispose()
             fsx_simconnect = Nothing
-            stationsRegsitered = False
+            stationsRegistered = False
             RaiseEvent sendSimconnectMessage("Sim Msg: Connection closed")
             If mConnected = True Then
                 mConnected = False
@@ -430,10 +430,10 @@ Public Class SimConnect_Main
                 ' Payload stations are registered and requested once, on the first base-data
                 ' record that reports at least one station. Later records never re-register, even
                 ' if the count changes.
-                If gen.numStations > 0 AndAlso stationsRegsitered = False Then
-                    mSimconnectPayload.RegsiterPayloadStations(fsx_simconnect, gen.numStations)
+                If gen.numStations > 0 AndAlso stationsRegistered = False Then
+                    mSimconnectPayload.RegisterPayloadStations(fsx_simconnect, gen.numStations)
                     mSimconnectPayload.requestData(fsx_simconnect)
-                    stationsRegsitered = True
+                    stationsRegistered = True
                 End If
 
                 RaiseEvent sendGeneralData(gen)
@@ -627,11 +627,8 @@ Public Class SimConnect_Main
     ''' </summary>
     Public Sub SetPayloadData(s7 As Struct7)
 
-        ' Create a new struct to set the payload data
-        Dim myvalue As New SimConnectStructs.Struct7
-        myvalue = s7
         ' Transmits data to the sim.
-        fsx_simconnect.SetDataOnSimObject(SimConnectEnums.DEFINITIONS.Struct7, 0, Microsoft.FlightSimulator.SimConnect.SIMCONNECT_DATA_SET_FLAG.DEFAULT, myvalue)
+        fsx_simconnect.SetDataOnSimObject(SimConnectEnums.DEFINITIONS.Struct7, 0, Microsoft.FlightSimulator.SimConnect.SIMCONNECT_DATA_SET_FLAG.DEFAULT, s7)
 
     End Sub
     ''' <summary>

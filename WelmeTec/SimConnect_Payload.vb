@@ -9,7 +9,7 @@ Public Class SimConnect_Payload
     ''' Any positive stationCount registers the same 61 stations. A count of zero or less adds
     ''' nothing to Struct7.
     ''' </summary>
-    Friend Sub RegsiterPayloadStations(fsx_simconnect As SimConnect, stationCount As Integer)
+    Friend Sub RegisterPayloadStations(fsx_simconnect As SimConnect, stationCount As Integer)
         If stationCount > 0 Then
             For s As Integer = 0 To 60
                 ' Station variable indexes start at 1 while datum IDs start at 0. For example, s =
