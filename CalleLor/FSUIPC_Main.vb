@@ -87,33 +87,33 @@ Public Class FSUIPC_Main
     ''' Zero becomes 1, and any nonzero value, negatives included, becomes 0. The caller's variable
     ''' is changed through ByRef.
     ''' </summary>
-    Public Sub Toggle(ByRef Arg1 As Byte)
-        If (Arg1 = 0) Then
-            Arg1 = 1
+    Public Sub Toggle(ByRef value As Byte)
+        If (value = 0) Then
+            value = 1
         Else
-            Arg1 = 0
+            value = 0
         End If
     End Sub
 
     ''' <summary>
     ''' Same rule as the Byte overload.
     ''' </summary>
-    Public Sub Toggle(ByRef Arg1 As Short)
-        If (Arg1 = 0) Then
-            Arg1 = 1
+    Public Sub Toggle(ByRef value As Short)
+        If (value = 0) Then
+            value = 1
         Else
-            Arg1 = 0
+            value = 0
         End If
     End Sub
 
     ''' <summary>
     ''' Same rule as the Byte overload.
     ''' </summary>
-    Public Sub Toggle(ByRef Arg1 As Integer)
-        If (Arg1 = 0) Then
-            Arg1 = 1
+    Public Sub Toggle(ByRef value As Integer)
+        If (value = 0) Then
+            value = 1
         Else
-            Arg1 = 0
+            value = 0
         End If
     End Sub
 
@@ -193,8 +193,7 @@ Public Class FSUIPC_Main
 
         Dim atomName As String
 
-        Dim FS_Version, Lib_Version, Time, itemp As Integer
-        Dim ret As Boolean
+        Dim fsVersionToken, libVersionToken, Time, versionToken As Integer
         Dim FS98 As Boolean
         Dim Atom_iter As Integer
 
@@ -296,13 +295,13 @@ Public Class FSUIPC_Main
 
             ' Request server version and if FS is connected
 
-            If Not (FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Read(13060, 4, itemp, dwResult)) Then
+            If Not (FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Read(13060, 4, versionToken, dwResult)) Then
                 FSUIPC_Close()
                 FSUIPC_Open = False
                 Exit Function
             End If
 
-            If Not (FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Read(13064, 4, FS_Version, dwResult)) Then
+            If Not (FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Read(13064, 4, fsVersionToken, dwResult)) Then
                 FSUIPC_Close()
                 FSUIPC_Open = False
                 Exit Function
@@ -310,7 +309,7 @@ Public Class FSUIPC_Main
 
             ' VB's And does not short-circuit, so FSUIPC_Write runs on every pass. Only a write
             ' failure on the first pass (Time = 1) aborts the open.
-            If (Time < 2 And Not (FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Write(13066, 2, Lib_Version, dwResult))) Then
+            If (Time < 2 And Not (FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Write(13066, 2, libVersionToken, dwResult))) Then
                 FSUIPC_Close()
                 FSUIPC_Open = False
                 Exit Function
@@ -324,11 +323,11 @@ Public Class FSUIPC_Main
                 Exit Function
             End If
 
-            ret = FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Get(itemp, FSUIPC_Data.FSUIPC_Version)
+            FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Get(versionToken, FSUIPC_Data.FSUIPC_Version)
 
-            ret = FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Get(FS_Version, FSUIPC_Data.FSUIPC_FS_Version)
+            FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Get(fsVersionToken, FSUIPC_Data.FSUIPC_FS_Version)
 
-            ret = FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Get(Lib_Version, FSUIPC_Data.FSUIPC_Lib_Version)
+            FSUIPC_Data.mFSUIPCFunctions.FSUIPC_Get(libVersionToken, FSUIPC_Data.FSUIPC_Lib_Version)
 
             ' At most five passes with 100 ms sleeps, so a silent server costs roughly half a
             ' second before the version check fails.
