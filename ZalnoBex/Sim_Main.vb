@@ -92,70 +92,67 @@ Public Class Sim_Main
         ' is narrowed to Single, so a Double of 1234.56789 becomes about 1234.5679.
         Dim dataStruct As New SimConnectStructs.Struct7
 
-        With dataStruct
-            dataStruct.payloadStationweight00 = value.payloadStationweight00
-            dataStruct.payloadStationweight01 = value.payloadStationweight01
-            dataStruct.payloadStationweight02 = value.payloadStationweight02
-            dataStruct.payloadStationweight03 = value.payloadStationweight03
-            dataStruct.payloadStationweight04 = value.payloadStationweight04
-            dataStruct.payloadStationweight05 = value.payloadStationweight05
-            dataStruct.payloadStationweight06 = value.payloadStationweight06
-            dataStruct.payloadStationweight07 = value.payloadStationweight07
-            dataStruct.payloadStationweight08 = value.payloadStationweight08
-            dataStruct.payloadStationweight09 = value.payloadStationweight09
-            dataStruct.payloadStationweight10 = value.payloadStationweight10
-            dataStruct.payloadStationweight11 = value.payloadStationweight11
-            dataStruct.payloadStationweight12 = value.payloadStationweight12
-            dataStruct.payloadStationweight13 = value.payloadStationweight13
-            dataStruct.payloadStationweight14 = value.payloadStationweight14
-            dataStruct.payloadStationweight15 = value.payloadStationweight15
-            dataStruct.payloadStationweight16 = value.payloadStationweight16
-            dataStruct.payloadStationweight17 = value.payloadStationweight17
-            dataStruct.payloadStationweight18 = value.payloadStationweight18
-            dataStruct.payloadStationweight19 = value.payloadStationweight19
-            dataStruct.payloadStationweight20 = value.payloadStationweight20
-            dataStruct.payloadStationweight21 = value.payloadStationweight21
-            dataStruct.payloadStationweight22 = value.payloadStationweight22
-            dataStruct.payloadStationweight23 = value.payloadStationweight23
-            dataStruct.payloadStationweight24 = value.payloadStationweight24
-            dataStruct.payloadStationweight25 = value.payloadStationweight25
-            dataStruct.payloadStationweight26 = value.payloadStationweight26
-            dataStruct.payloadStationweight27 = value.payloadStationweight27
-            dataStruct.payloadStationweight28 = value.payloadStationweight28
-            dataStruct.payloadStationweight29 = value.payloadStationweight29
-            dataStruct.payloadStationweight30 = value.payloadStationweight30
-            dataStruct.payloadStationweight31 = value.payloadStationweight31
-            dataStruct.payloadStationweight32 = value.payloadStationweight32
-            dataStruct.payloadStationweight33 = value.payloadStationweight33
-            dataStruct.payloadStationweight34 = value.payloadStationweight34
-            dataStruct.payloadStationweight35 = value.payloadStationweight35
-            dataStruct.payloadStationweight36 = value.payloadStationweight36
-            dataStruct.payloadStationweight37 = value.payloadStationweight37
-            dataStruct.payloadStationweight38 = value.payloadStationweight38
-            dataStruct.payloadStationweight39 = value.payloadStationweight39
-            dataStruct.payloadStationweight40 = value.payloadStationweight40
-            dataStruct.payloadStationweight41 = value.payloadStationweight41
-            dataStruct.payloadStationweight42 = value.payloadStationweight42
-            dataStruct.payloadStationweight43 = value.payloadStationweight43
-            dataStruct.payloadStationweight44 = value.payloadStationweight44
-            dataStruct.payloadStationweight45 = value.payloadStationweight45
-            dataStruct.payloadStationweight46 = value.payloadStationweight46
-            dataStruct.payloadStationweight47 = value.payloadStationweight47
-            dataStruct.payloadStationweight48 = value.payloadStationweight48
-            dataStruct.payloadStationweight49 = value.payloadStationweight49
-            dataStruct.payloadStationweight50 = value.payloadStationweight50
-            dataStruct.payloadStationweight51 = value.payloadStationweight51
-            dataStruct.payloadStationweight52 = value.payloadStationweight52
-            dataStruct.payloadStationweight53 = value.payloadStationweight53
-            dataStruct.payloadStationweight54 = value.payloadStationweight54
-            dataStruct.payloadStationweight55 = value.payloadStationweight55
-            dataStruct.payloadStationweight56 = value.payloadStationweight56
-            dataStruct.payloadStationweight57 = value.payloadStationweight57
-            dataStruct.payloadStationweight58 = value.payloadStationweight58
-            dataStruct.payloadStationweight59 = value.payloadStationweight59
-            dataStruct.payloadStationweight60 = value.payloadStationweight60
-
-        End With
+        dataStruct.payloadStationweight00 = value.payloadStationweight00
+        dataStruct.payloadStationweight01 = value.payloadStationweight01
+        dataStruct.payloadStationweight02 = value.payloadStationweight02
+        dataStruct.payloadStationweight03 = value.payloadStationweight03
+        dataStruct.payloadStationweight04 = value.payloadStationweight04
+        dataStruct.payloadStationweight05 = value.payloadStationweight05
+        dataStruct.payloadStationweight06 = value.payloadStationweight06
+        dataStruct.payloadStationweight07 = value.payloadStationweight07
+        dataStruct.payloadStationweight08 = value.payloadStationweight08
+        dataStruct.payloadStationweight09 = value.payloadStationweight09
+        dataStruct.payloadStationweight10 = value.payloadStationweight10
+        dataStruct.payloadStationweight11 = value.payloadStationweight11
+        dataStruct.payloadStationweight12 = value.payloadStationweight12
+        dataStruct.payloadStationweight13 = value.payloadStationweight13
+        dataStruct.payloadStationweight14 = value.payloadStationweight14
+        dataStruct.payloadStationweight15 = value.payloadStationweight15
+        dataStruct.payloadStationweight16 = value.payloadStationweight16
+        dataStruct.payloadStationweight17 = value.payloadStationweight17
+        dataStruct.payloadStationweight18 = value.payloadStationweight18
+        dataStruct.payloadStationweight19 = value.payloadStationweight19
+        dataStruct.payloadStationweight20 = value.payloadStationweight20
+        dataStruct.payloadStationweight21 = value.payloadStationweight21
+        dataStruct.payloadStationweight22 = value.payloadStationweight22
+        dataStruct.payloadStationweight23 = value.payloadStationweight23
+        dataStruct.payloadStationweight24 = value.payloadStationweight24
+        dataStruct.payloadStationweight25 = value.payloadStationweight25
+        dataStruct.payloadStationweight26 = value.payloadStationweight26
+        dataStruct.payloadStationweight27 = value.payloadStationweight27
+        dataStruct.payloadStationweight28 = value.payloadStationweight28
+        dataStruct.payloadStationweight29 = value.payloadStationweight29
+        dataStruct.payloadStationweight30 = value.payloadStationweight30
+        dataStruct.payloadStationweight31 = value.payloadStationweight31
+        dataStruct.payloadStationweight32 = value.payloadStationweight32
+        dataStruct.payloadStationweight33 = value.payloadStationweight33
+        dataStruct.payloadStationweight34 = value.payloadStationweight34
+        dataStruct.payloadStationweight35 = value.payloadStationweight35
+        dataStruct.payloadStationweight36 = value.payloadStationweight36
+        dataStruct.payloadStationweight37 = value.payloadStationweight37
+        dataStruct.payloadStationweight38 = value.payloadStationweight38
+        dataStruct.payloadStationweight39 = value.payloadStationweight39
+        dataStruct.payloadStationweight40 = value.payloadStationweight40
+        dataStruct.payloadStationweight41 = value.payloadStationweight41
+        dataStruct.payloadStationweight42 = value.payloadStationweight42
+        dataStruct.payloadStationweight43 = value.payloadStationweight43
+        dataStruct.payloadStationweight44 = value.payloadStationweight44
+        dataStruct.payloadStationweight45 = value.payloadStationweight45
+        dataStruct.payloadStationweight46 = value.payloadStationweight46
+        dataStruct.payloadStationweight47 = value.payloadStationweight47
+        dataStruct.payloadStationweight48 = value.payloadStationweight48
+        dataStruct.payloadStationweight49 = value.payloadStationweight49
+        dataStruct.payloadStationweight50 = value.payloadStationweight50
+        dataStruct.payloadStationweight51 = value.payloadStationweight51
+        dataStruct.payloadStationweight52 = value.payloadStationweight52
+        dataStruct.payloadStationweight53 = value.payloadStationweight53
+        dataStruct.payloadStationweight54 = value.payloadStationweight54
+        dataStruct.payloadStationweight55 = value.payloadStationweight55
+        dataStruct.payloadStationweight56 = value.payloadStationweight56
+        dataStruct.payloadStationweight57 = value.payloadStationweight57
+        dataStruct.payloadStationweight58 = value.payloadStationweight58
+        dataStruct.payloadStationweight59 = value.payloadStationweight59
+        dataStruct.payloadStationweight60 = value.payloadStationweight60
 
         mSimConnect.SetPayloadData(dataStruct)
     End Sub
@@ -212,20 +209,16 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct1
 
-        With dataStruct
-
-            dataStruct.exitPctOpen = value.exitPctOpen
-            dataStruct.gForce = value.gForce
-            dataStruct.latitude = value.latitude
-            dataStruct.longitude = value.longitude
-            dataStruct.title = value.title
-            dataStruct.electronics = value.electronics
-            dataStruct.avionics = value.avionics
-            dataStruct.simPaused = value.simPaused
-            dataStruct.jetwayOpen = value.jetwayOpen
-            dataStruct.numStations = value.numStations
-
-        End With
+        dataStruct.exitPctOpen = value.exitPctOpen
+        dataStruct.gForce = value.gForce
+        dataStruct.latitude = value.latitude
+        dataStruct.longitude = value.longitude
+        dataStruct.title = value.title
+        dataStruct.electronics = value.electronics
+        dataStruct.avionics = value.avionics
+        dataStruct.simPaused = value.simPaused
+        dataStruct.jetwayOpen = value.jetwayOpen
+        dataStruct.numStations = value.numStations
 
         RaiseEvent sendGeneralData(dataStruct)
     End Sub
@@ -233,21 +226,17 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct2
 
-        With dataStruct
-
-            dataStruct.beaconOn = value.beaconOn
-            dataStruct.cabinOn = value.cabinOn
-            dataStruct.landingOn = value.landingOn
-            dataStruct.lightsStates = value.lightsStates
-            dataStruct.logoOn = value.logoOn
-            dataStruct.navOn = value.navOn
-            dataStruct.panelOn = value.panelOn
-            dataStruct.recognitionOn = value.recognitionOn
-            dataStruct.strobeOn = value.strobeOn
-            dataStruct.taxiOn = value.taxiOn
-            dataStruct.wingOn = value.wingOn
-
-        End With
+        dataStruct.beaconOn = value.beaconOn
+        dataStruct.cabinOn = value.cabinOn
+        dataStruct.landingOn = value.landingOn
+        dataStruct.lightsStates = value.lightsStates
+        dataStruct.logoOn = value.logoOn
+        dataStruct.navOn = value.navOn
+        dataStruct.panelOn = value.panelOn
+        dataStruct.recognitionOn = value.recognitionOn
+        dataStruct.strobeOn = value.strobeOn
+        dataStruct.taxiOn = value.taxiOn
+        dataStruct.wingOn = value.wingOn
 
         RaiseEvent sendLightsData(dataStruct)
     End Sub
@@ -255,19 +244,15 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct3
 
-        With dataStruct
-
-            dataStruct.groundSpeed = value.groundSpeed
-            dataStruct.airspeedTrue = value.airspeedTrue
-            dataStruct.airspeedIndicated = value.airspeedIndicated
-            dataStruct.simOnGround = value.simOnGround
-            dataStruct.indicatedAltitude = value.indicatedAltitude
-            dataStruct.overspeedWarning = value.overspeedWarning
-            dataStruct.ParkingBrake = value.ParkingBrake
-            dataStruct.stallWarning = value.stallWarning
-            dataStruct.verticalSpeed = value.verticalSpeed
-
-        End With
+        dataStruct.groundSpeed = value.groundSpeed
+        dataStruct.airspeedTrue = value.airspeedTrue
+        dataStruct.airspeedIndicated = value.airspeedIndicated
+        dataStruct.simOnGround = value.simOnGround
+        dataStruct.indicatedAltitude = value.indicatedAltitude
+        dataStruct.overspeedWarning = value.overspeedWarning
+        dataStruct.ParkingBrake = value.ParkingBrake
+        dataStruct.stallWarning = value.stallWarning
+        dataStruct.verticalSpeed = value.verticalSpeed
 
         RaiseEvent sendInstrumentData(dataStruct)
     End Sub
@@ -275,24 +260,20 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct4
 
-        With dataStruct
-
-            dataStruct.engineType = value.engineType
-            dataStruct.numEngines = value.numEngines
-            dataStruct.engine1Running = value.engine1Running
-            dataStruct.engine2Running = value.engine2Running
-            dataStruct.engine3Running = value.engine3Running
-            dataStruct.engine4Running = value.engine4Running
-            dataStruct.hydraulic1pressure = value.hydraulic1pressure
-            dataStruct.hydraulic2pressure = value.hydraulic2pressure
-            dataStruct.hydraulic3pressure = value.hydraulic3pressure
-            dataStruct.hydraulic4pressure = value.hydraulic4pressure
-            dataStruct.engineThrottleLeverPosn1 = value.engineThrottleLeverPosn1
-            dataStruct.engineThrottleLeverPosn2 = value.engineThrottleLeverPosn2
-            dataStruct.engineThrottleLeverPosn3 = value.engineThrottleLeverPosn3
-            dataStruct.engineThrottleLeverPosn4 = value.engineThrottleLeverPosn4
-
-        End With
+        dataStruct.engineType = value.engineType
+        dataStruct.numEngines = value.numEngines
+        dataStruct.engine1Running = value.engine1Running
+        dataStruct.engine2Running = value.engine2Running
+        dataStruct.engine3Running = value.engine3Running
+        dataStruct.engine4Running = value.engine4Running
+        dataStruct.hydraulic1pressure = value.hydraulic1pressure
+        dataStruct.hydraulic2pressure = value.hydraulic2pressure
+        dataStruct.hydraulic3pressure = value.hydraulic3pressure
+        dataStruct.hydraulic4pressure = value.hydraulic4pressure
+        dataStruct.engineThrottleLeverPosn1 = value.engineThrottleLeverPosn1
+        dataStruct.engineThrottleLeverPosn2 = value.engineThrottleLeverPosn2
+        dataStruct.engineThrottleLeverPosn3 = value.engineThrottleLeverPosn3
+        dataStruct.engineThrottleLeverPosn4 = value.engineThrottleLeverPosn4
 
         RaiseEvent sendEngineData(dataStruct)
     End Sub
@@ -300,21 +281,17 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct5
 
-        With dataStruct
-
-            dataStruct.altitude = value.altitude
-            dataStruct.altitudeAboveGround = value.altitudeAboveGround
-            dataStruct.bank = value.bank
-            dataStruct.heading = value.heading
-            dataStruct.latitude = value.latitude
-            dataStruct.longitude = value.longitude
-            dataStruct.magVar = value.magVar
-            dataStruct.pitch = value.pitch
-            dataStruct.timeOfDay = value.timeOfDay
-            dataStruct.windDirection = value.windDirection
-            dataStruct.windSpeed = value.windSpeed
-
-        End With
+        dataStruct.altitude = value.altitude
+        dataStruct.altitudeAboveGround = value.altitudeAboveGround
+        dataStruct.bank = value.bank
+        dataStruct.heading = value.heading
+        dataStruct.latitude = value.latitude
+        dataStruct.longitude = value.longitude
+        dataStruct.magVar = value.magVar
+        dataStruct.pitch = value.pitch
+        dataStruct.timeOfDay = value.timeOfDay
+        dataStruct.windDirection = value.windDirection
+        dataStruct.windSpeed = value.windSpeed
 
         RaiseEvent sendEnvironmentData(dataStruct)
     End Sub
@@ -322,19 +299,15 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct6
 
-        With dataStruct
-
-            dataStruct.brakePosition = value.brakePosition
-            dataStruct.flapsAvailable = value.flapsAvailable
-            dataStruct.flapsPosn = value.flapsPosn
-            dataStruct.gearPosn = value.gearPosn
-            dataStruct.gearRetractable = value.gearRetractable
-            dataStruct.numFlapSettings = value.numFlapSettings
-            dataStruct.aileronDeflection = value.aileronDeflection
-            dataStruct.rudderDeflection = value.rudderDeflection
-            dataStruct.elevatorDeflection = value.elevatorDeflection
-
-        End With
+        dataStruct.brakePosition = value.brakePosition
+        dataStruct.flapsAvailable = value.flapsAvailable
+        dataStruct.flapsPosn = value.flapsPosn
+        dataStruct.gearPosn = value.gearPosn
+        dataStruct.gearRetractable = value.gearRetractable
+        dataStruct.numFlapSettings = value.numFlapSettings
+        dataStruct.aileronDeflection = value.aileronDeflection
+        dataStruct.rudderDeflection = value.rudderDeflection
+        dataStruct.elevatorDeflection = value.elevatorDeflection
 
         RaiseEvent sendControlsData(dataStruct)
     End Sub
@@ -342,12 +315,8 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct8
 
-        With dataStruct
-
-            dataStruct.CofGPerc = value.CofGPerc
-            dataStruct.CofGPercLat = value.CofGPercLat
-
-        End With
+        dataStruct.CofGPerc = value.CofGPerc
+        dataStruct.CofGPercLat = value.CofGPercLat
 
         RaiseEvent sendCofGData(dataStruct)
     End Sub
@@ -377,71 +346,67 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct7
 
-        With dataStruct
-
-            dataStruct.payloadStationweight00 = value.payloadStationweight00
-            dataStruct.payloadStationweight01 = value.payloadStationweight01
-            dataStruct.payloadStationweight02 = value.payloadStationweight02
-            dataStruct.payloadStationweight03 = value.payloadStationweight03
-            dataStruct.payloadStationweight04 = value.payloadStationweight04
-            dataStruct.payloadStationweight05 = value.payloadStationweight05
-            dataStruct.payloadStationweight06 = value.payloadStationweight06
-            dataStruct.payloadStationweight07 = value.payloadStationweight07
-            dataStruct.payloadStationweight08 = value.payloadStationweight08
-            dataStruct.payloadStationweight09 = value.payloadStationweight09
-            dataStruct.payloadStationweight10 = value.payloadStationweight10
-            dataStruct.payloadStationweight11 = value.payloadStationweight11
-            dataStruct.payloadStationweight12 = value.payloadStationweight12
-            dataStruct.payloadStationweight13 = value.payloadStationweight13
-            dataStruct.payloadStationweight14 = value.payloadStationweight14
-            dataStruct.payloadStationweight15 = value.payloadStationweight15
-            dataStruct.payloadStationweight16 = value.payloadStationweight16
-            dataStruct.payloadStationweight17 = value.payloadStationweight17
-            dataStruct.payloadStationweight18 = value.payloadStationweight18
-            dataStruct.payloadStationweight19 = value.payloadStationweight19
-            dataStruct.payloadStationweight20 = value.payloadStationweight20
-            dataStruct.payloadStationweight21 = value.payloadStationweight21
-            dataStruct.payloadStationweight22 = value.payloadStationweight22
-            dataStruct.payloadStationweight23 = value.payloadStationweight23
-            dataStruct.payloadStationweight24 = value.payloadStationweight24
-            dataStruct.payloadStationweight25 = value.payloadStationweight25
-            dataStruct.payloadStationweight26 = value.payloadStationweight26
-            dataStruct.payloadStationweight27 = value.payloadStationweight27
-            dataStruct.payloadStationweight28 = value.payloadStationweight28
-            dataStruct.payloadStationweight29 = value.payloadStationweight29
-            dataStruct.payloadStationweight30 = value.payloadStationweight30
-            dataStruct.payloadStationweight31 = value.payloadStationweight31
-            dataStruct.payloadStationweight32 = value.payloadStationweight32
-            dataStruct.payloadStationweight33 = value.payloadStationweight33
-            dataStruct.payloadStationweight34 = value.payloadStationweight34
-            dataStruct.payloadStationweight35 = value.payloadStationweight35
-            dataStruct.payloadStationweight36 = value.payloadStationweight36
-            dataStruct.payloadStationweight37 = value.payloadStationweight37
-            dataStruct.payloadStationweight38 = value.payloadStationweight38
-            dataStruct.payloadStationweight39 = value.payloadStationweight39
-            dataStruct.payloadStationweight40 = value.payloadStationweight40
-            dataStruct.payloadStationweight41 = value.payloadStationweight41
-            dataStruct.payloadStationweight42 = value.payloadStationweight42
-            dataStruct.payloadStationweight43 = value.payloadStationweight43
-            dataStruct.payloadStationweight44 = value.payloadStationweight44
-            dataStruct.payloadStationweight45 = value.payloadStationweight45
-            dataStruct.payloadStationweight46 = value.payloadStationweight46
-            dataStruct.payloadStationweight47 = value.payloadStationweight47
-            dataStruct.payloadStationweight48 = value.payloadStationweight48
-            dataStruct.payloadStationweight49 = value.payloadStationweight49
-            dataStruct.payloadStationweight50 = value.payloadStationweight50
-            dataStruct.payloadStationweight51 = value.payloadStationweight51
-            dataStruct.payloadStationweight52 = value.payloadStationweight52
-            dataStruct.payloadStationweight53 = value.payloadStationweight53
-            dataStruct.payloadStationweight54 = value.payloadStationweight54
-            dataStruct.payloadStationweight55 = value.payloadStationweight55
-            dataStruct.payloadStationweight56 = value.payloadStationweight56
-            dataStruct.payloadStationweight57 = value.payloadStationweight57
-            dataStruct.payloadStationweight58 = value.payloadStationweight58
-            dataStruct.payloadStationweight59 = value.payloadStationweight59
-            dataStruct.payloadStationweight60 = value.payloadStationweight60
-
-        End With
+        dataStruct.payloadStationweight00 = value.payloadStationweight00
+        dataStruct.payloadStationweight01 = value.payloadStationweight01
+        dataStruct.payloadStationweight02 = value.payloadStationweight02
+        dataStruct.payloadStationweight03 = value.payloadStationweight03
+        dataStruct.payloadStationweight04 = value.payloadStationweight04
+        dataStruct.payloadStationweight05 = value.payloadStationweight05
+        dataStruct.payloadStationweight06 = value.payloadStationweight06
+        dataStruct.payloadStationweight07 = value.payloadStationweight07
+        dataStruct.payloadStationweight08 = value.payloadStationweight08
+        dataStruct.payloadStationweight09 = value.payloadStationweight09
+        dataStruct.payloadStationweight10 = value.payloadStationweight10
+        dataStruct.payloadStationweight11 = value.payloadStationweight11
+        dataStruct.payloadStationweight12 = value.payloadStationweight12
+        dataStruct.payloadStationweight13 = value.payloadStationweight13
+        dataStruct.payloadStationweight14 = value.payloadStationweight14
+        dataStruct.payloadStationweight15 = value.payloadStationweight15
+        dataStruct.payloadStationweight16 = value.payloadStationweight16
+        dataStruct.payloadStationweight17 = value.payloadStationweight17
+        dataStruct.payloadStationweight18 = value.payloadStationweight18
+        dataStruct.payloadStationweight19 = value.payloadStationweight19
+        dataStruct.payloadStationweight20 = value.payloadStationweight20
+        dataStruct.payloadStationweight21 = value.payloadStationweight21
+        dataStruct.payloadStationweight22 = value.payloadStationweight22
+        dataStruct.payloadStationweight23 = value.payloadStationweight23
+        dataStruct.payloadStationweight24 = value.payloadStationweight24
+        dataStruct.payloadStationweight25 = value.payloadStationweight25
+        dataStruct.payloadStationweight26 = value.payloadStationweight26
+        dataStruct.payloadStationweight27 = value.payloadStationweight27
+        dataStruct.payloadStationweight28 = value.payloadStationweight28
+        dataStruct.payloadStationweight29 = value.payloadStationweight29
+        dataStruct.payloadStationweight30 = value.payloadStationweight30
+        dataStruct.payloadStationweight31 = value.payloadStationweight31
+        dataStruct.payloadStationweight32 = value.payloadStationweight32
+        dataStruct.payloadStationweight33 = value.payloadStationweight33
+        dataStruct.payloadStationweight34 = value.payloadStationweight34
+        dataStruct.payloadStationweight35 = value.payloadStationweight35
+        dataStruct.payloadStationweight36 = value.payloadStationweight36
+        dataStruct.payloadStationweight37 = value.payloadStationweight37
+        dataStruct.payloadStationweight38 = value.payloadStationweight38
+        dataStruct.payloadStationweight39 = value.payloadStationweight39
+        dataStruct.payloadStationweight40 = value.payloadStationweight40
+        dataStruct.payloadStationweight41 = value.payloadStationweight41
+        dataStruct.payloadStationweight42 = value.payloadStationweight42
+        dataStruct.payloadStationweight43 = value.payloadStationweight43
+        dataStruct.payloadStationweight44 = value.payloadStationweight44
+        dataStruct.payloadStationweight45 = value.payloadStationweight45
+        dataStruct.payloadStationweight46 = value.payloadStationweight46
+        dataStruct.payloadStationweight47 = value.payloadStationweight47
+        dataStruct.payloadStationweight48 = value.payloadStationweight48
+        dataStruct.payloadStationweight49 = value.payloadStationweight49
+        dataStruct.payloadStationweight50 = value.payloadStationweight50
+        dataStruct.payloadStationweight51 = value.payloadStationweight51
+        dataStruct.payloadStationweight52 = value.payloadStationweight52
+        dataStruct.payloadStationweight53 = value.payloadStationweight53
+        dataStruct.payloadStationweight54 = value.payloadStationweight54
+        dataStruct.payloadStationweight55 = value.payloadStationweight55
+        dataStruct.payloadStationweight56 = value.payloadStationweight56
+        dataStruct.payloadStationweight57 = value.payloadStationweight57
+        dataStruct.payloadStationweight58 = value.payloadStationweight58
+        dataStruct.payloadStationweight59 = value.payloadStationweight59
+        dataStruct.payloadStationweight60 = value.payloadStationweight60
 
         RaiseEvent sendPayloadData(dataStruct)
     End Sub
@@ -479,22 +444,18 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct1
 
-        With dataStruct
-
-            dataStruct.exitPctOpen = value.exitPctOpen
-            dataStruct.gForce = value.gForce
-            ' Latitude and longitude are converted to Single, which keeps about seven significant
-            ' digits. Near 51 degrees latitude one step is 2^-18 degrees, about 0.4 m. Near 170
-            ' degrees longitude it is 2^-16 degrees, about 1.7 m at the equator.
-            dataStruct.latitude = CSng(value.latitude)
-            dataStruct.longitude = CSng(value.longitude)
-            dataStruct.title = value.title
-            dataStruct.electronics = value.electronics
-            dataStruct.avionics = value.avionics
-            dataStruct.simPaused = value.simPaused
-            dataStruct.numStations = value.numStations
-
-        End With
+        dataStruct.exitPctOpen = value.exitPctOpen
+        dataStruct.gForce = value.gForce
+        ' Latitude and longitude are converted to Single, which keeps about seven significant
+        ' digits. Near 51 degrees latitude one step is 2^-18 degrees, about 0.4 m. Near 170
+        ' degrees longitude it is 2^-16 degrees, about 1.7 m at the equator.
+        dataStruct.latitude = CSng(value.latitude)
+        dataStruct.longitude = CSng(value.longitude)
+        dataStruct.title = value.title
+        dataStruct.electronics = value.electronics
+        dataStruct.avionics = value.avionics
+        dataStruct.simPaused = value.simPaused
+        dataStruct.numStations = value.numStations
 
         RaiseEvent sendGeneralData(dataStruct)
     End Sub
@@ -506,20 +467,16 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct2
 
-        With dataStruct
-
-            dataStruct.navOn = value.navOn
-            dataStruct.beaconOn = value.beaconOn
-            dataStruct.landingOn = value.landingOn
-            dataStruct.taxiOn = value.taxiOn
-            dataStruct.strobeOn = value.strobeOn
-            dataStruct.panelOn = value.panelOn
-            dataStruct.recognitionOn = value.recognitionOn
-            dataStruct.wingOn = value.wingOn
-            dataStruct.logoOn = value.logoOn
-            dataStruct.cabinOn = value.cabinOn
-
-        End With
+        dataStruct.navOn = value.navOn
+        dataStruct.beaconOn = value.beaconOn
+        dataStruct.landingOn = value.landingOn
+        dataStruct.taxiOn = value.taxiOn
+        dataStruct.strobeOn = value.strobeOn
+        dataStruct.panelOn = value.panelOn
+        dataStruct.recognitionOn = value.recognitionOn
+        dataStruct.wingOn = value.wingOn
+        dataStruct.logoOn = value.logoOn
+        dataStruct.cabinOn = value.cabinOn
 
         RaiseEvent sendLightsData(dataStruct)
     End Sub
@@ -527,19 +484,15 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct3
 
-        With dataStruct
-
-            dataStruct.airspeedIndicated = value.airspeedIndicated
-            dataStruct.airspeedTrue = value.airspeedTrue
-            dataStruct.groundSpeed = value.groundSpeed
-            dataStruct.indicatedAltitude = value.indicatedAltitude
-            dataStruct.overspeedWarning = value.overspeedWarning
-            dataStruct.ParkingBrake = value.ParkingBrake
-            dataStruct.simOnGround = value.simOnGround
-            dataStruct.stallWarning = value.stallWarning
-            dataStruct.verticalSpeed = value.verticalSpeed
-
-        End With
+        dataStruct.airspeedIndicated = value.airspeedIndicated
+        dataStruct.airspeedTrue = value.airspeedTrue
+        dataStruct.groundSpeed = value.groundSpeed
+        dataStruct.indicatedAltitude = value.indicatedAltitude
+        dataStruct.overspeedWarning = value.overspeedWarning
+        dataStruct.ParkingBrake = value.ParkingBrake
+        dataStruct.simOnGround = value.simOnGround
+        dataStruct.stallWarning = value.stallWarning
+        dataStruct.verticalSpeed = value.verticalSpeed
 
         RaiseEvent sendInstrumentData(dataStruct)
     End Sub
@@ -547,23 +500,20 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct4
 
-        With dataStruct
-
-            dataStruct.engineType = value.engineType
-            dataStruct.numEngines = value.numEngines
-            dataStruct.engine1Running = value.engine1Running
-            dataStruct.engine2Running = value.engine2Running
-            dataStruct.engine3Running = value.engine3Running
-            dataStruct.engine4Running = value.engine4Running
-            dataStruct.hydraulic1pressure = value.hydraulic1pressure
-            dataStruct.hydraulic2pressure = value.hydraulic2pressure
-            dataStruct.hydraulic3pressure = value.hydraulic3pressure
-            dataStruct.hydraulic4pressure = value.hydraulic4pressure
-            dataStruct.engineThrottleLeverPosn1 = value.engineThrottleLeverPosn1
-            dataStruct.engineThrottleLeverPosn2 = value.engineThrottleLeverPosn2
-            dataStruct.engineThrottleLeverPosn3 = value.engineThrottleLeverPosn3
-            dataStruct.engineThrottleLeverPosn4 = value.engineThrottleLeverPosn4
-        End With
+        dataStruct.engineType = value.engineType
+        dataStruct.numEngines = value.numEngines
+        dataStruct.engine1Running = value.engine1Running
+        dataStruct.engine2Running = value.engine2Running
+        dataStruct.engine3Running = value.engine3Running
+        dataStruct.engine4Running = value.engine4Running
+        dataStruct.hydraulic1pressure = value.hydraulic1pressure
+        dataStruct.hydraulic2pressure = value.hydraulic2pressure
+        dataStruct.hydraulic3pressure = value.hydraulic3pressure
+        dataStruct.hydraulic4pressure = value.hydraulic4pressure
+        dataStruct.engineThrottleLeverPosn1 = value.engineThrottleLeverPosn1
+        dataStruct.engineThrottleLeverPosn2 = value.engineThrottleLeverPosn2
+        dataStruct.engineThrottleLeverPosn3 = value.engineThrottleLeverPosn3
+        dataStruct.engineThrottleLeverPosn4 = value.engineThrottleLeverPosn4
 
         RaiseEvent sendEngineData(dataStruct)
     End Sub
@@ -571,19 +521,17 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct5
 
-        With dataStruct
-            dataStruct.altitude = value.altitude
-            dataStruct.latitude = value.latitude
-            dataStruct.longitude = value.longitude
-            dataStruct.altitudeAboveGround = value.altitudeAboveGround
-            dataStruct.bank = value.bank
-            dataStruct.heading = value.heading
-            dataStruct.magVar = value.magVar
-            dataStruct.pitch = value.pitch
-            dataStruct.timeOfDay = value.timeOfDay
-            dataStruct.windDirection = value.windDirection
-            dataStruct.windSpeed = value.windSpeed
-        End With
+        dataStruct.altitude = value.altitude
+        dataStruct.latitude = value.latitude
+        dataStruct.longitude = value.longitude
+        dataStruct.altitudeAboveGround = value.altitudeAboveGround
+        dataStruct.bank = value.bank
+        dataStruct.heading = value.heading
+        dataStruct.magVar = value.magVar
+        dataStruct.pitch = value.pitch
+        dataStruct.timeOfDay = value.timeOfDay
+        dataStruct.windDirection = value.windDirection
+        dataStruct.windSpeed = value.windSpeed
 
         RaiseEvent sendEnvironmentData(dataStruct)
     End Sub
@@ -591,18 +539,15 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct6
 
-        With dataStruct
-
-            dataStruct.brakePosition = value.brakePosition
-            dataStruct.flapsAvailable = value.flapsAvailable
-            dataStruct.flapsPosn = value.flapsPosn
-            dataStruct.gearPosn = value.gearPosn
-            dataStruct.gearRetractable = value.gearRetractable
-            dataStruct.numFlapSettings = value.numFlapSettings
-            dataStruct.aileronDeflection = value.aileronDeflection
-            dataStruct.rudderDeflection = value.rudderDeflection
-            dataStruct.elevatorDeflection = value.elevatorDeflection
-        End With
+        dataStruct.brakePosition = value.brakePosition
+        dataStruct.flapsAvailable = value.flapsAvailable
+        dataStruct.flapsPosn = value.flapsPosn
+        dataStruct.gearPosn = value.gearPosn
+        dataStruct.gearRetractable = value.gearRetractable
+        dataStruct.numFlapSettings = value.numFlapSettings
+        dataStruct.aileronDeflection = value.aileronDeflection
+        dataStruct.rudderDeflection = value.rudderDeflection
+        dataStruct.elevatorDeflection = value.elevatorDeflection
 
         RaiseEvent sendControlsData(dataStruct)
     End Sub
@@ -610,14 +555,10 @@ Public Class Sim_Main
 
         Dim dataStruct As New Sim_Structs.Struct8
 
-        With dataStruct
-
-            dataStruct.CofGPerc = value.CofGPerc
-            ' The lateral value is always 0 on this path, so consumers can't tell a centred load
-            ' from a missing reading.
-            dataStruct.CofGPercLat = 0
-
-        End With
+        dataStruct.CofGPerc = value.CofGPerc
+        ' The lateral value is always 0 on this path, so consumers can't tell a centred load
+        ' from a missing reading.
+        dataStruct.CofGPercLat = 0
 
         RaiseEvent sendCofGData(dataStruct)
     End Sub
