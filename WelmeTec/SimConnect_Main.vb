@@ -406,7 +406,7 @@ Public Class SimConnect_Main
     End Sub
 
     Private Sub fsx_simconnect_OnRecvSimobjectData(ByVal sender As Microsoft.FlightSimulator.SimConnect.SimConnect, ByVal data As SIMCONNECT_RECV_SIMOBJECT_DATA)
-        Dim l As Struct2
+        Dim lights As Struct2
         Dim gen As Struct1
         Dim engine As Struct4
         Dim instruments As Struct3
@@ -447,11 +447,10 @@ Public Class SimConnect_Main
                 'Set current lat/long, used for submitting of weather request
                 mLat = gen.latitude
                 mLong = gen.longitude
-                Exit Select
             Case SimConnectEnums.DATA_REQUESTS.REQUEST_LIGHTS
-                l = CType(data.dwData(0), Struct2)
-                SetLights(l)
-                RaiseEvent sendLightingData(l)
+                lights = CType(data.dwData(0), Struct2)
+                SetLights(lights)
+                RaiseEvent sendLightingData(lights)
 
             Case SimConnectEnums.DATA_REQUESTS.REQUEST_INSTRUMENTS
                 instruments = CType(data.dwData(0), Struct3)
