@@ -27,7 +27,7 @@ Public Class FS9_PMDG1900
         value = DraroFenUtil.DraroFen_String_Methods.RemoveKeyValueQuotes(value)
         value = DraroFenUtil.DraroFen_String_Methods.insertLineFeedChar(value)
         value = DraroFenUtil.DraroFen_String_Methods.insertTabChar(value)
-        Return value.Split(Chr(10))
+        Return value.Split(ControlChars.Lf)
     End Function
     Private Shared Sub GetEngines(ByVal perfData() As String)
         Dim processed As Boolean = False

@@ -67,7 +67,7 @@ Public Class FS_CLS
             Dim tmpData As String()
             If Not perfData Is Nothing Then
                 Dim ctr As Integer
-                For ctr = 0 To perfData.Length - 1 Step 1
+                For ctr = 0 To perfData.Length - 1
                     If InStr(perfData(ctr).Trim.ToLower, "engine", CompareMethod.Text) > 0 Then
                         tmpData = perfData(ctr).Split(New [Char]() {":"c})
                         DraroFen_AircraftProps.Engines = tmpData(1).Trim()
@@ -94,12 +94,12 @@ Public Class FS_CLS
             Dim tmpData As String(), unit As String
 
             If Not perfData Is Nothing Then
-                For ctr = 0 To perfData.Length - 1 Step 1
+                For ctr = 0 To perfData.Length - 1
                     ' Only the first line containing "service ceiling" is used.
                     If InStr(perfData(ctr).Trim.ToLower, "service ceiling", CompareMethod.Text) > 0 Then
                         tmpData = perfData(ctr).Trim().Split(New [Char]() {":"c})
                         If tmpData Is Nothing Then Exit For
-                        For cl = 0 To tmpData.Length - 1 Step 1
+                        For cl = 0 To tmpData.Length - 1
                             ' The unit is taken from the last character of each trimmed piece, so
                             ' "ft" is recognised by its "t" and metres by "m". A label piece such as
                             ' "Service Ceiling" ends in "g" and is ignored. A later piece with the
@@ -142,7 +142,7 @@ Public Class FS_CLS
             Dim unit As String
             Dim tmpData As String()
             If Not perfData Is Nothing Then
-                For ctr = 0 To perfData.Length - 1 Step 1
+                For ctr = 0 To perfData.Length - 1
                     If InStr(perfData(ctr).Trim.ToLower, "max range", CompareMethod.Text) > 0 Then
                         tmpData = perfData(ctr).Split(New [Char]() {":"c})
                         ' Only the text between the first and second colon is examined, split on
@@ -151,7 +151,7 @@ Public Class FS_CLS
                         ' trimming.
                         tmpData = tmpData(1).Trim.Split(New [Char]() {"@"c})
                         If tmpData Is Nothing Then Exit For
-                        For cl = 0 To tmpData.Length - 1 Step 1
+                        For cl = 0 To tmpData.Length - 1
                             unit = Strings.Right(tmpData(cl).Trim, 2).ToLower
                             If unit = "nm" Then
                                 ' A first character that is not a digit, such as a leading space
@@ -220,13 +220,13 @@ Public Class FS_CLS
             Dim tmpData As String()
 
             If Not perfData Is Nothing Then
-                For ctr = 0 To perfData.Length - 1 Step 1
+                For ctr = 0 To perfData.Length - 1
                     ' Matches the first line containing "fuel" anywhere. The whole line is split
                     ' on colons, so every unit on that line is checked.
                     If InStr(perfData(ctr).Trim.ToLower, "fuel", CompareMethod.Text) > 0 Then
                         tmpData = perfData(ctr).Trim().Split(New [Char]() {":"c})
                         If tmpData Is Nothing Then Exit For
-                        For cl = 0 To tmpData.Length - 1 Step 1
+                        For cl = 0 To tmpData.Length - 1
                             ' The two-letter checks must come before the single "l" test, because
                             ' "gal" also ends in "l" and would otherwise be stored as litres. Only
                             ' a piece whose ending matches none of "al", "lb", "bs", "kg" or "gs"
@@ -308,7 +308,7 @@ Public Class FS_CLS
         Try
             Dim ctr As Integer
             If Not perfData Is Nothing Then
-                For ctr = 0 To perfData.Length - 1 Step 1
+                For ctr = 0 To perfData.Length - 1
                     ' Both spellings of the label are accepted.
                     If InStr(perfData(ctr).Trim.ToLower, "length", CompareMethod.Text) > 0 Or InStr(perfData(ctr).Trim.ToLower, "lenght", CompareMethod.Text) > 0 Then
                         strStart = InStr(perfData(ctr).ToLower, "length", CompareMethod.Text)
@@ -346,7 +346,7 @@ Public Class FS_CLS
         Try
             Dim ctr As Integer
             If Not perfData Is Nothing Then
-                For ctr = 0 To perfData.Length - 1 Step 1
+                For ctr = 0 To perfData.Length - 1
                     If InStr(perfData(ctr).Trim.ToLower, "height", CompareMethod.Text) > 0 Then
                         strStart = InStr(perfData(ctr).ToLower, "height", CompareMethod.Text)
                         tmp = Strings.Mid(perfData(ctr), strStart + 7)
@@ -379,7 +379,7 @@ Public Class FS_CLS
         Try
             Dim ctr As Integer
             If Not perfData Is Nothing Then
-                For ctr = 0 To perfData.Length - 1 Step 1
+                For ctr = 0 To perfData.Length - 1
                     If InStr(perfData(ctr).Trim.ToLower, "span", CompareMethod.Text) > 0 Then
                         strStart = InStr(perfData(ctr).ToLower, "span", CompareMethod.Text)
                         ' The offset is 5 because "span" is four characters plus one separator.
@@ -414,7 +414,7 @@ Public Class FS_CLS
         Dim tmpData As String() = Nothing
         Try
             If Not perfData Is Nothing Then
-                For ctr = 0 To perfData.Length - 1 Step 1
+                For ctr = 0 To perfData.Length - 1
                     If InStr(perfData(ctr).Trim.ToLower, "seating", CompareMethod.Text) > 0 Or InStr(perfData(ctr).Trim.ToLower, "passenger", CompareMethod.Text) > 0 Then
                         ' The seat count is read from the line after the label, not from the label
                         ' line itself.
@@ -511,7 +511,7 @@ Public Class FS_CLS
                     ' this loop.
                     tmpData = DraroFen_AircraftProps.Maximum_Seating.Split(New [Char]() {" "c})
                     If tmpData.Length > 1 Then
-                        For ctr = 0 To tmpData.Length - 1 Step 1
+                        For ctr = 0 To tmpData.Length - 1
                             If IsNumeric(tmpData(ctr)) Then
                                 If CInt(tmpData(ctr)) <= 80 Then
                                     DraroFen_AircraftProps.Cabin_Type = "Other"

@@ -87,7 +87,7 @@ Public Class FS_Other
             value = insertTabChar(value)
             ' Lines are split on LF here and fields on tab inside each getter. Every getter
             ' therefore depends on the layout left by the three calls above.
-            Return value.Split(Microsoft.VisualBasic.Chr(10))
+            Return value.Split(ControlChars.Lf)
 
         Catch ex As Exception
             Return Nothing
@@ -152,7 +152,7 @@ Public Class FS_Other
                         Else
                             tmpValue = removeQuotes(perfData(intCounter1 + 1))
                         End If
-                        tmpArray = tmpValue.Trim.Split(Microsoft.VisualBasic.Chr(9))
+                        tmpArray = tmpValue.Trim.Split(ControlChars.Tab)
                         If tmpArray Is Nothing Then Exit For
                         Dim intCounter2 As Integer
                         For intCounter2 = 0 To tmpArray.Length - 1
@@ -208,7 +208,7 @@ Public Class FS_Other
                         Else
                             tmpValue = removeQuotes(perfData(intCounter1 + 1))
                         End If
-                        tmpArray = tmpValue.Split(Microsoft.VisualBasic.Chr(9))
+                        tmpArray = tmpValue.Split(ControlChars.Tab)
                         If tmpArray Is Nothing Then Exit For
                         Dim intCounter2 As Integer
                         For intCounter2 = 0 To tmpArray.Length - 1
@@ -286,7 +286,7 @@ Public Class FS_Other
                         Else
                             tmpValue = removeQuotes(perfData(intCounter1 + 1))
                         End If
-                        tmpArray = tmpValue.Split(Microsoft.VisualBasic.Chr(9))
+                        tmpArray = tmpValue.Split(ControlChars.Tab)
                         If tmpArray Is Nothing Then Exit For
                         Dim intCounter2 As Integer
                         For intCounter2 = 0 To tmpArray.Length - 1
@@ -373,7 +373,7 @@ Public Class FS_Other
                         Else
                             tmpValue = removeQuotes(perfData(intCounter1 + 1))
                         End If
-                        tmpArray = tmpValue.Split(Microsoft.VisualBasic.Chr(9))
+                        tmpArray = tmpValue.Split(ControlChars.Tab)
                         If tmpArray Is Nothing Then Exit For
                         Dim intCounter2 As Integer
                         For intCounter2 = 0 To tmpArray.Length - 1
@@ -442,7 +442,7 @@ Public Class FS_Other
                         Else
                             tmpValue = removeQuotes(perfData(intCounter1 + 1))
                         End If
-                        tmpArray = tmpValue.Split(Microsoft.VisualBasic.Chr(9))
+                        tmpArray = tmpValue.Split(ControlChars.Tab)
                         If tmpArray Is Nothing Then Exit For
                         Dim intCounter2 As Integer
                         For intCounter2 = 0 To tmpArray.Length - 1
@@ -511,7 +511,7 @@ Public Class FS_Other
                         Else
                             tmpValue = removeQuotes(perfData(intCounter1 + 1))
                         End If
-                        tmpArray = tmpValue.Split(Microsoft.VisualBasic.Chr(9))
+                        tmpArray = tmpValue.Split(ControlChars.Tab)
                         If tmpArray Is Nothing Then Exit For
                         Dim intCounter2 As Integer
                         For intCounter2 = 0 To tmpArray.Length - 1
@@ -585,7 +585,7 @@ Public Class FS_Other
                         ' the second tab-separated field of the keyword line itself.
                         If tmpValue.Trim = "" Then
                             tmpValue = removeQuotes(perfData(intCounter1))
-                            tmpArray = tmpValue.Split(Microsoft.VisualBasic.Chr(9))
+                            tmpArray = tmpValue.Split(ControlChars.Tab)
                             If tmpArray IsNot Nothing Then
                                 ' This needs at least two fields. With only one, the index throws,
                                 ' valueFound is still False, and the Catch sets "No Data".
@@ -654,7 +654,7 @@ Public Class FS_Other
                     ' decides. "up to 300 passengers" gives 300, so Wide-Body 3x4x3, and "12 to
                     ' 19" gives 12, so Other. If no word is numeric, Cabin_Type keeps its previous
                     ' value.
-                    tmpArray = DraroFen_AircraftProps.Maximum_Seating.Split(Microsoft.VisualBasic.Chr(32))
+                    tmpArray = DraroFen_AircraftProps.Maximum_Seating.Split(" "c)
                     If tmpArray.Length > 1 Then
                         For intCounter1 = 0 To tmpArray.Length - 1
                             If IsNumeric(tmpArray(intCounter1)) Then
@@ -724,7 +724,7 @@ Public Class FS_Other
                         Else
                             tmpValue = removeQuotes(perfData(intCounter1 + 1))
                         End If
-                        tmpArray = tmpValue.Split(Microsoft.VisualBasic.Chr(9))
+                        tmpArray = tmpValue.Split(ControlChars.Tab)
                         If tmpArray Is Nothing Then Exit For
                         Dim intCounter2 As Integer
                         For intCounter2 = 0 To tmpArray.Length - 1
