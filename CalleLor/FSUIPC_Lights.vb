@@ -103,7 +103,7 @@ Public Class FSUIPC_Lights
 
             ' Bit i of the word goes to lightsArray(i), and bits 10 and up are ignored. Example:
             ' lightsStates = 5 (binary 101) turns on nav and landing only.
-            For i As Integer = 0 To lightsArray.Length - 1 Step 1
+            For i As Integer = 0 To lightsArray.Length - 1
                 ' Masking with 2^i and then dividing by 2^i always yields 0 or 1.
                 lightsArray(i) = CInt((lights And (Math.Pow(2, i))) / (Math.Pow(2, i)))
             Next
